@@ -559,8 +559,8 @@ Public Class procedures
                     Dim departmentCount As Integer = 0
                     For Each invoiceDept As InvoiceDepartmentResult In thisInvoice.Departments
                         If (invoiceDept.Description.Contains("Credit")) Then thisInvoice.Type = "Credit"
-                        thisInvoice.Departments.Item(departmentCount).AmountExTax = Math.Abs(invoiceDept.AmountExTax)
-                        thisInvoice.Departments.Item(departmentCount).AmountIncTax = Math.Abs(invoiceDept.AmountIncTax)
+                        thisInvoice.Departments.Item(departmentCount).AmountExTax = Math.Abs(CDbl(invoiceDept.AmountExTax))
+                        thisInvoice.Departments.Item(departmentCount).AmountIncTax = Math.Abs(CDbl(invoiceDept.AmountIncTax))
                         tempTotalAmountex += thisInvoice.Departments.Item(departmentCount).AmountExTax
                         tempTotalAmountInc += thisInvoice.Departments.Item(departmentCount).AmountIncTax
                         departmentCount += 1
@@ -621,8 +621,8 @@ Public Class procedures
                     For Each invoiceDept As SupplierInvoiceDepartmentResult In thisInvoice.Departments
                         If (invoiceDept.AmountExTax < 0) Then thisInvoiceIsCredit = True
 
-                        thisInvoice.Departments.Item(departmentCount).AmountExTax = Math.Abs(invoiceDept.AmountExTax)
-                        thisInvoice.Departments.Item(departmentCount).AmountIncTax = Math.Abs(invoiceDept.AmountIncTax)
+                        thisInvoice.Departments.Item(departmentCount).AmountExTax = Math.Abs(CDbl(invoiceDept.AmountExTax))
+                        thisInvoice.Departments.Item(departmentCount).AmountIncTax = Math.Abs(CDbl(invoiceDept.AmountIncTax))
                         tempTotalAmountex += thisInvoice.Departments.Item(departmentCount).AmountExTax
                         tempTotalAmountInc += thisInvoice.Departments.Item(departmentCount).AmountIncTax
                         departmentCount += 1
@@ -688,7 +688,7 @@ Public Class procedures
                 Else
                     thisJournal.type = "Debit"
                 End If
-                thisJournal.Amount = Math.Abs(thisJournal.Amount)
+                thisJournal.Amount = Math.Abs(CDbl(thisJournal.Amount))
                 Journals.Add(thisJournal)
                 rowCount += 1
             Next
