@@ -178,7 +178,7 @@ Partial Public Class AccountingLinkMain
                 Else
                     ' Only "no" lets the import go ahead. "yes" and "unknown" show a message, and
                     ' any other value skips this type without a message.
-                    clientExist = client_exist()
+                    clientExist = common.client_exist()
                 End If
 
                 If clientExist = "no" Then
@@ -191,7 +191,7 @@ Partial Public Class AccountingLinkMain
                         If System.IO.File.Exists(settingsPath + write_file_name) = True Then System.IO.File.Delete(settingsPath + write_file_name)
                     Catch ex As Exception
                         txttoadd = "Problem accessing directory to write Export File. " & ex.Message
-                        writeLogToTalreVo("", "Error", txttoadd, 0, "")
+                        common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
                         ' Exit Sub here skips everything after it, including the closing steps at
                         ' the end of this method.
                         Exit Sub
@@ -217,7 +217,7 @@ Partial Public Class AccountingLinkMain
                         m_objOdbcConn.Close()
                     Catch ex As Exception
                         client_success = False
-                        writeLogToTalreVo("", "Error getting Clients from MYOB", ex.Message, 0, "")
+                        common.writeLogToTalreVo("", "Error getting Clients from MYOB", ex.Message, 0, "")
                         m_objOdbcConn.Close()
 
                     End Try
@@ -243,7 +243,7 @@ Partial Public Class AccountingLinkMain
                 If cb_skipRecordsCheck.Checked = True Then
                     supplierExist = "no"
                 Else
-                    supplierExist = supplier_exist()
+                    supplierExist = common.supplier_exist()
                 End If
 
                 If supplierExist = "no" Then
@@ -261,7 +261,7 @@ Partial Public Class AccountingLinkMain
                         If System.IO.File.Exists(settingsPath + write_file_name) = True Then System.IO.File.Delete(settingsPath + write_file_name)
                     Catch ex As Exception
                         txttoadd = "Problem accessing directory to write Export File. " & ex.Message
-                        writeLogToTalreVo("", "Error", txttoadd, 0, "")
+                        common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
                         Exit Sub
                     End Try
 
@@ -282,7 +282,7 @@ Partial Public Class AccountingLinkMain
                         m_objOdbcConn.Close()
                     Catch ex As Exception
                         client_success = False
-                        writeLogToTalreVo("", "Error getting Suppliers from MYOB", ex.Message, 0, "")
+                        common.writeLogToTalreVo("", "Error getting Suppliers from MYOB", ex.Message, 0, "")
                         m_objOdbcConn.Close()
                     End Try
 
@@ -302,7 +302,7 @@ Partial Public Class AccountingLinkMain
                 If cb_skipRecordsCheck.Checked = True Then
                     employeeExist = "no"
                 Else
-                    employeeExist = employee_exist()
+                    employeeExist = common.employee_exist()
                 End If
 
                 If employeeExist = "no" Then
@@ -320,7 +320,7 @@ Partial Public Class AccountingLinkMain
                         If System.IO.File.Exists(settingsPath + write_file_name) = True Then System.IO.File.Delete(settingsPath + write_file_name)
                     Catch ex As Exception
                         txttoadd = "Problem accessing directory to write Export File. " & ex.Message
-                        writeLogToTalreVo("", "Error", txttoadd, 0, "")
+                        common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
                         Exit Sub
                     End Try
 
@@ -341,7 +341,7 @@ Partial Public Class AccountingLinkMain
                         m_objOdbcConn.Close()
                     Catch ex As Exception
                         client_success = False
-                        writeLogToTalreVo("", "Error getting Employees from MYOB", ex.Message, 0, "")
+                        common.writeLogToTalreVo("", "Error getting Employees from MYOB", ex.Message, 0, "")
                         m_objOdbcConn.Close()
                     End Try
 
@@ -422,7 +422,7 @@ Partial Public Class AccountingLinkMain
 
                     Catch ex As Exception
                         txttoadd = ex.Message
-                        writeLogToTalreVo(thisClient.Name, "MYOB Customer", txttoadd, 3, "")
+                        common.writeLogToTalreVo(thisClient.Name, "MYOB Customer", txttoadd, 3, "")
                         initial_import_progress.AppendText(">> Customer: " & thisClient.Name & " - Failed <<" & vbNewLine)
                     End Try
 
@@ -469,7 +469,7 @@ Partial Public Class AccountingLinkMain
 
                     Catch ex As Exception
                         txttoadd = ex.Message
-                        writeLogToTalreVo(thisSupplier.Name, "MYOB Supplier", txttoadd, 3, "")
+                        common.writeLogToTalreVo(thisSupplier.Name, "MYOB Supplier", txttoadd, 3, "")
                         initial_import_progress.AppendText(">> Supplier: " & thisSupplier.Name & " - Failed <<" & vbNewLine)
                     End Try
 
@@ -516,7 +516,7 @@ Partial Public Class AccountingLinkMain
 
                     Catch ex As Exception
                         txttoadd = ex.Message
-                        writeLogToTalreVo(thisEmployee.Name, "MYOB Employee", txttoadd, 3, "")
+                        common.writeLogToTalreVo(thisEmployee.Name, "MYOB Employee", txttoadd, 3, "")
                         initial_import_progress.AppendText(">> Employee: " & thisEmployee.Name & " - Failed <<" & vbNewLine)
                     End Try
 
@@ -648,7 +648,7 @@ Partial Public Class AccountingLinkMain
                                 ' once the next batch starts. The clone is shallow, so it holds
                                 ' the same NewCardInfo objects.
                                 failed_CardUpdate.Add(rollbackCardUpdate.Clone())
-                                writeLogToTalreVo("", "Error", ex.Message, 0, "")
+                                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
 
                             End Try
 
@@ -674,7 +674,7 @@ Partial Public Class AccountingLinkMain
                                 odbcTran.Commit()
 
                             Catch ex As Exception
-                                writeLogToTalreVo("", "Error", ex.Message, 0, "")
+                                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
                                 ' If both inserts fail for the same batch, the batch is added here
                                 ' a second time. Its cards then appear twice in the error message
                                 ' and in the file.
@@ -708,7 +708,7 @@ Partial Public Class AccountingLinkMain
 
                         Next
                     Next
-                    writeLogToTalreVo("", "Error", errortoadd, 0, "")
+                    common.writeLogToTalreVo("", "Error", errortoadd, 0, "")
                 End If
 
                 ' write_file_name still holds whichever type was handled last in the import step,
@@ -718,13 +718,13 @@ Partial Public Class AccountingLinkMain
                 ' which the two inserts run.
                 If write_errorlist2.Count > 0 Then
                     For Each thisline As String In write_errorlist2
-                        If Not thisline Is Nothing Then write_excel(settingsPath, thisline, write_file_name)
+                        If Not thisline Is Nothing Then common.write_excel(settingsPath, thisline, write_file_name)
                     Next
                 End If
 
                 If write_errorlist.Count > 0 Then
                     For Each thisline As String In write_errorlist
-                        If Not thisline Is Nothing Then write_excel(settingsPath, thisline, write_file_name)
+                        If Not thisline Is Nothing Then common.write_excel(settingsPath, thisline, write_file_name)
                     Next
                 End If
             End If
@@ -792,7 +792,7 @@ Partial Public Class AccountingLinkMain
 
                             Catch ex As Exception
                                 failed_CardUpdate.Add(rollbackCardUpdate.Clone())
-                                writeLogToTalreVo("", "Error", ex.Message, 0, "")
+                                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
 
                             End Try
                         End If
@@ -815,7 +815,7 @@ Partial Public Class AccountingLinkMain
                                 odbcTran.Commit()
 
                             Catch ex As Exception
-                                writeLogToTalreVo("", "Error", ex.Message, 0, "")
+                                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
                                 failed_CardUpdate.Add(rollbackCardUpdate.Clone())
 
                             End Try
@@ -840,19 +840,19 @@ Partial Public Class AccountingLinkMain
 
                         Next
                     Next
-                    writeLogToTalreVo("", "Error", errortoadd, 0, "")
+                    common.writeLogToTalreVo("", "Error", errortoadd, 0, "")
                 End If
                 write_file_name = "\myobSupplierIDUpdate.txt"
 
                 If write_errorlist2.Count > 0 Then
                     For Each thisline As String In write_errorlist2
-                        If Not thisline Is Nothing Then write_excel(settingsPath, thisline, write_file_name)
+                        If Not thisline Is Nothing Then common.write_excel(settingsPath, thisline, write_file_name)
                     Next
                 End If
 
                 If write_errorlist.Count > 0 Then
                     For Each thisline As String In write_errorlist
-                        If Not thisline Is Nothing Then write_excel(settingsPath, thisline, write_file_name)
+                        If Not thisline Is Nothing Then common.write_excel(settingsPath, thisline, write_file_name)
                     Next
                 End If
             End If
@@ -916,12 +916,12 @@ Partial Public Class AccountingLinkMain
 
                             Catch ex As OdbcException
                                 failed_CardUpdate.Add(rollbackCardUpdate.Clone())
-                                writeLogToTalreVo("", "Error", ex.Message, 0, "")
+                                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
                                 commandCardUpdate.Cancel()
 
                             Catch ex As Exception
                                 failed_CardUpdate.Add(rollbackCardUpdate.Clone())
-                                writeLogToTalreVo("", "Error", ex.Message, 0, "")
+                                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
                                 commandCardUpdate.Cancel()
 
                             End Try
@@ -947,7 +947,7 @@ Partial Public Class AccountingLinkMain
                                 odbcTran.Commit()
 
                             Catch ex As Exception
-                                writeLogToTalreVo("", "Error", ex.Message, 0, "")
+                                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
                                 failed_CardUpdate.Add(rollbackCardUpdate.Clone())
 
                             End Try
@@ -972,19 +972,19 @@ Partial Public Class AccountingLinkMain
 
                         Next
                     Next
-                    writeLogToTalreVo("", "Error", errortoadd, 0, "")
+                    common.writeLogToTalreVo("", "Error", errortoadd, 0, "")
                 End If
                 write_file_name = "\myobEmployeeIDUpdate.txt"
 
                 If write_errorlist2.Count > 0 Then
                     For Each thisline As String In write_errorlist2
-                        If Not thisline Is Nothing Then write_excel(settingsPath, thisline, write_file_name)
+                        If Not thisline Is Nothing Then common.write_excel(settingsPath, thisline, write_file_name)
                     Next
                 End If
 
                 If write_errorlist.Count > 0 Then
                     For Each thisline As String In write_errorlist
-                        If Not thisline Is Nothing Then write_excel(settingsPath, thisline, write_file_name)
+                        If Not thisline Is Nothing Then common.write_excel(settingsPath, thisline, write_file_name)
                     Next
                 End If
             End If

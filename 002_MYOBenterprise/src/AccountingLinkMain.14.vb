@@ -15,7 +15,7 @@ Partial Public Class AccountingLinkMain
     ''' globalCountry, and it may show a message box. An empty string means no connection string was
     ''' built.
     ''' </summary>
-    Public Function myobCS_OLD(Optional ByVal matchID As String = "") As Object
+    Public Function myobCS(Optional ByVal matchID As String = "") As Object
         Dim cardID As String
         Dim key As String
 

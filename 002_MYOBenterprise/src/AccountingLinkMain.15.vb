@@ -19,8 +19,8 @@ Partial Public Class AccountingLinkMain
         lbl_clients_error.Text = 0
         lbl_clients_error.BackColor = Color.White
 
-        If debug = True Then write_debug("------------------------------")
-        If debug = True Then write_debug("Exporting Clients")
+        If debug = True Then common.write_debug("------------------------------")
+        If debug = True Then common.write_debug("Exporting Clients")
         Dim tmpCompanyID As String
         Dim tmprowcounter As Integer
         Dim tmpcontinue As Boolean
@@ -82,23 +82,23 @@ Partial Public Class AccountingLinkMain
                 If client_inactive_cb.Value = True Then
                   tmprowcounter += 1
                   lbl_clients_loaded.Text = "Skipping " + tmprowcounter.ToString + " of " + client_count.ToString
-                  writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", "Skipping", 1, "")
+                  common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", "Skipping", 1, "")
                   ' Lets the progress label repaint and lets a stop request set stopme before the
                   ' next row.
                   Application.DoEvents()
 
                   If debug = True Then
                     txttoadd = "Never Export"
-                    write_debug(txttoadd)
-                    writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
+                    common.write_debug(txttoadd)
+                    common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
                   End If
 
                   ' Outside test mode a skipped record is flagged too, just like an exported one.
                   If cb_testmode.Checked = True Then         'Test Mode
                     If debug = True Then
                       txttoadd = "TEST MODE - RECORD NOT FLAGGED"
-                      write_debug(txttoadd)
-                      writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
+                      common.write_debug(txttoadd)
+                      common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
                     End If
                     tmpcontinue = False
                   Else
@@ -109,14 +109,14 @@ Partial Public Class AccountingLinkMain
                   lbl_clients_loaded.Text = "Exporting " + tmprowcounter.ToString + " of " + client_count.ToString
                   If debug = True Then
                     txttoadd = "Exporting Client " + MYOB_Name + " " + MYOB_RN
-                    write_debug(txttoadd)
-                    writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
+                    common.write_debug(txttoadd)
+                    common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
                   End If
                   Application.DoEvents()
 
                   ' Opened for this row only. A successful row closes it again after the commit.
                   m_objOdbcConn.Open()
-                  If debug = True Then write_debug("SQL Connection #1 Open")
+                  If debug = True Then common.write_debug("SQL Connection #1 Open")
 
                   Dim myTran As OdbcTransaction
                   ' The transaction wraps a single statement. If ExecuteNonQuery throws, Commit
@@ -130,17 +130,17 @@ Partial Public Class AccountingLinkMain
                   ' "Exported" is logged only after the commit has succeeded.
                   myTran.Commit()
                   m_objOdbcConn.Close()
-                  writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", "Exported into MYOB", 1, "")
+                  common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", "Exported into MYOB", 1, "")
 
-                  If debug = True Then write_debug("SQL Connection #1 Closed")
+                  If debug = True Then common.write_debug("SQL Connection #1 Closed")
 
                   ' Test mode still runs and commits the SQL in the accounting file. It only stops
                   ' the record from being flagged.
                   If cb_testmode.Checked = True Then         'Test Mode
                     If debug = True Then
                       txttoadd = "TEST MODE - RECORD NOT FLAGGED"
-                      write_debug(txttoadd)
-                      writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
+                      common.write_debug(txttoadd)
+                      common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 10, "")
                     End If
                     tmpcontinue = False
                   Else
@@ -165,8 +165,8 @@ Partial Public Class AccountingLinkMain
                 ' An empty or missing Warning writes nothing. Otherwise the log level is 6 when
                 ' Flagged is "1" and 7 for anything else.
                 If client_custom_flag("Warning") <> "" Then
-                  writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", client_custom_flag("Warning"), If(client_custom_flag("Flagged") = "1", 6, 7), "")
-                  If debug = True Then write_debug(MYOB_Name + " " + client_custom_flag("Warning"))
+                  common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", client_custom_flag("Warning"), If(client_custom_flag("Flagged") = "1", 6, 7), "")
+                  If debug = True Then common.write_debug(MYOB_Name + " " + client_custom_flag("Warning"))
                 End If
               End If
 
@@ -177,7 +177,7 @@ Partial Public Class AccountingLinkMain
               ' instead and is counted. InStr here is case-sensitive, so only the lower-case word
               ' matches.
               If InStr(Ex_.Message, "substituted") <> 0 And Not cb_testmode.Checked Then          'Test Mode
-                If debug = True Then write_debug("Record Substituted in MYOB")
+                If debug = True Then common.write_debug("Record Substituted in MYOB")
                 ' Same flagging steps as the success path above, so a substituted record is marked
                 ' exactly like an exported one.
                 client_custom_flag = New NameValueCollection
@@ -187,8 +187,8 @@ Partial Public Class AccountingLinkMain
                   client_custom_flag = My.Forms.Search_Data.v10Flag("Client", MYOB_RN)
                 End If
                 If client_custom_flag("Warning") <> "" Then
-                   writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", client_custom_flag("Warning"), If(client_custom_flag("Flagged") = "1", 6, 7), "")
-                  If debug = True Then write_debug(MYOB_Name + " " + client_custom_flag("Warning"))
+                   common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", client_custom_flag("Warning"), If(client_custom_flag("Flagged") = "1", 6, 7), "")
+                  If debug = True Then common.write_debug(MYOB_Name + " " + client_custom_flag("Warning"))
                 End If
               Else
                 Dim msg_parts As String()
@@ -537,7 +537,7 @@ Partial Public Class AccountingLinkMain
                 If Tmp_Desc <> "" Then
                     txttoadd += " " + Tmp_Desc
                 End If
-                 writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 3, "")
+                 common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 3, "")
                 lbl_clients_error.Text += 1
                 If lbl_clients_error.Text >= 1 Then
                     lbl_clients_error.BackColor = Color.Red
@@ -547,15 +547,15 @@ Partial Public Class AccountingLinkMain
                 ' Closing the connection rolls back the transaction begun for this row, so nothing
                 ' is left half-posted. It also lets the next row's Open succeed.
                 m_objOdbcConn.Close()
-                If debug = True Then write_debug("SQL Connection #1 Closed")
+                If debug = True Then common.write_debug("SQL Connection #1 Closed")
               End If
             Catch ex As Exception
               ' Any other exception, including one raised before the SQL ran, is logged with its
               ' full message and counted the same way as a driver error.
               txttoadd = "Error Posting Client " + MYOB_Name + ": " + ex.Message
-              writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 3, "")
+              common.writeLogToTalreVo(MYOB_Name + " - " + MYOB_RN, "Client", txttoadd, 3, "")
               lbl_clients_error.Text += 1
-              If debug = True Then write_debug("An Error occured: " + ex.Message)
+              If debug = True Then common.write_debug("An Error occured: " + ex.Message)
               If lbl_clients_error.Text >= 1 Then
                 lbl_clients_error.BackColor = Color.Red
               Else
@@ -565,8 +565,8 @@ Partial Public Class AccountingLinkMain
 
         Next
         ' Written after every run, including one ended early by stopme.
-        writeLogToTalreVo("", "Info", "Finished sending Clients at " + Now.ToString, 9, "")
-        If debug = True Then write_debug("------------------------------")
+        common.writeLogToTalreVo("", "Info", "Finished sending Clients at " + Now.ToString, 9, "")
+        If debug = True Then common.write_debug("------------------------------")
     End Sub
 
 

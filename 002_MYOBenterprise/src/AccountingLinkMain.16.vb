@@ -32,8 +32,8 @@ Partial Public Class AccountingLinkMain
         lbl_sup_error.Text = 0
         lbl_sup_error.BackColor = Color.White
 
-        If debug Then write_debug("------------------------------")
-        If debug Then write_debug("Exporting Suppliers")
+        If debug Then common.write_debug("------------------------------")
+        If debug Then common.write_debug("Exporting Suppliers")
 
 
         Dim strResponse As String
@@ -102,10 +102,10 @@ Partial Public Class AccountingLinkMain
                         ' through all handled records against supplier_count.
                         count = count + 1
                         lbl_sup_loaded.Text = "Skipping " + count.ToString + " of " + supplier_count.ToString
-                        writeLogToTalreVo(filename + " - " + record_id, type, "Skipping", 1, "")
+                        common.writeLogToTalreVo(filename + " - " + record_id, type, "Skipping", 1, "")
                         ' In a single-line If, every statement after the colons runs only when
                         ' debug is set. Level 10 is used for these debug copies.
-                        If debug Then txttoadd = "Never Export" : write_debug(txttoadd) : writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
+                        If debug Then txttoadd = "Never Export" : common.write_debug(txttoadd) : common.writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
                         ' Lets the form repaint the progress label and handle pending input before
                         ' going on.
                         Application.DoEvents()
@@ -113,7 +113,7 @@ Partial Public Class AccountingLinkMain
                         ' again on the next run.
                         If cb_testmode.Checked = True Then
                             hasfile = False
-                            If debug Then txttoadd = "TEST MODE - RECORD NOT FLAGGED" : write_debug(txttoadd) : writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
+                            If debug Then txttoadd = "TEST MODE - RECORD NOT FLAGGED" : common.write_debug(txttoadd) : common.writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
                         Else
                             ' A never-export row is flagged back like an exported one, so it
                             ' leaves the source list even though nothing was posted.
@@ -122,9 +122,9 @@ Partial Public Class AccountingLinkMain
                     ElseIf select_dgv.Value = True Then
                         count = count + 1
                         lbl_sup_loaded.Text = "Exporting " + count.ToString + " of " + supplier_count.ToString
-                        If debug Then txttoadd = "Exporting" : write_debug(txttoadd) : writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
+                        If debug Then txttoadd = "Exporting" : common.write_debug(txttoadd) : common.writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
                         Application.DoEvents()
-                        If debug Then write_debug("SQL Connection #8 Open")
+                        If debug Then common.write_debug("SQL Connection #8 Open")
 
                         ' The connection is opened for each exported record and closed after its
                         ' commit, so each record is its own unit and a failed record does not undo
@@ -144,15 +144,15 @@ Partial Public Class AccountingLinkMain
 
                         ' This success entry uses the bare record_id, while the other entries use
                         ' the "Name - RecordNumber" label.
-                        writeLogToTalreVo(record_id, type, "Exported", 1, "")
+                        common.writeLogToTalreVo(record_id, type, "Exported", 1, "")
 
-                        If debug Then write_debug("SQL Connection #8 Closed")
+                        If debug Then common.write_debug("SQL Connection #8 Closed")
                         ' Test mode does not stop the posting. The SQL is already committed above,
                         ' and only the flag-back is left out, so the record stays listed in the
                         ' source and can be posted again on a later run.
                         If cb_testmode.Checked = True Then
                             hasfile = False
-                            If debug Then txttoadd = "TEST MODE - RECORD NOT FLAGGED" : write_debug(txttoadd) : writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
+                            If debug Then txttoadd = "TEST MODE - RECORD NOT FLAGGED" : common.write_debug(txttoadd) : common.writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 10, "")
                         Else
                             hasfile = True
                         End If
@@ -181,8 +181,8 @@ Partial Public Class AccountingLinkMain
                     ' nothing is logged then. The log level is 6 when Flagged is "1" and 7
                     ' otherwise.
                     If warning("Warning") <> "" Then
-                        writeLogToTalreVo(filename + " - " + record_id, type, warning("Warning"), If(warning("Flagged") = "1", 6, 7), "")
-                        If debug Then write_debug(filename + " " + warning("Warning"))
+                        common.writeLogToTalreVo(filename + " - " + record_id, type, warning("Warning"), If(warning("Flagged") = "1", 6, 7), "")
+                        If debug Then common.write_debug(filename + " " + warning("Warning"))
                     End If
 
                 End If
@@ -200,8 +200,8 @@ Partial Public Class AccountingLinkMain
                         myNVC2 = Search_Data.v10Flag(type.Replace(" ", ""), record_id)
                     End If
                     If myNVC2("Warning") <> "" Then
-                        writeLogToTalreVo(filename + " - " + record_id, type, myNVC2("Warning"), If(myNVC2("Flagged") = "1", 6, 7), "")
-                        If debug Then write_debug(filename + " " + myNVC2("Warning"))
+                        common.writeLogToTalreVo(filename + " - " + record_id, type, myNVC2("Warning"), If(myNVC2("Flagged") = "1", 6, 7), "")
+                        If debug Then common.write_debug(filename + " " + myNVC2("Warning"))
                     End If
                 Else
                     ' Only the text after the last "ODBC]" is kept, or the whole message if none
@@ -546,10 +546,10 @@ Partial Public Class AccountingLinkMain
                     ' difference is the card ID suffix.
                     If talrevo_value = "" Then
                         txttoadd = "Error Posting " + type + ": " + errortext
-                        writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 3, "")
+                        common.writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 3, "")
                     Else
                         txttoadd = "Error Posting " + type + ": " + errortext + " " + talrevo_value
-                        writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 3, "")
+                        common.writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 3, "")
                     End If
 
                     ' The label text doubles as the error counter: "2" + 1 converts to the number
@@ -564,14 +564,14 @@ Partial Public Class AccountingLinkMain
                     ' Open on an already-open connection throws, so closing here lets the next
                     ' exported row open it again.
                     m_objOdbcConn.Close()
-                    If debug Then write_debug("SQL Connection #8 Closed")
+                    If debug Then common.write_debug("SQL Connection #8 Closed")
                 End If
 
             Catch ex2 As Exception
                 ' Any non-ODBC failure, including one raised while flagging, is logged with its
                 ' raw message and counted like a posting error.
                 txttoadd = "Error Posting " + type + ": " + ex2.Message
-                writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 3, "")
+                common.writeLogToTalreVo(filename + " - " + record_id, type, txttoadd, 3, "")
                 lbl_sup_error.Text = lbl_sup_error.Text + 1
                 If (lbl_sup_error.Text >= 1) Then
                     lbl_sup_error.BackColor = Color.Red
@@ -583,7 +583,7 @@ Partial Public Class AccountingLinkMain
 
         ' Written once after the loop, also when the run was stopped early. It has no record label
         ' and uses level 9.
-        writeLogToTalreVo("", "Info", "Finished sending Suppliers and Contractors at " + Now.ToString, 9, "")
+        common.writeLogToTalreVo("", "Info", "Finished sending Suppliers and Contractors at " + Now.ToString, 9, "")
 
     End Sub
 

@@ -395,7 +395,7 @@ Partial Public Class AccountingLinkMain
         common.iniSave("PROXY", "ON", proxystring)
         common.iniSave("PROXY", "SERVER", txt_proxy.Text)
         common.iniSave("PROXY", "UN", txt_proxyUN.Text)
-        common.iniSave("PROXY", "PASS", Crypto.Encrypt(txt_proxyPass.Text, "ENCRYPTION_KEY_PLACEHOLDER"))
+        common.iniSave("PROXY", "PASS", Crypto.Encrypt(txt_proxyPass.Text, "YOUR_ENCRYPTION_KEY"))
     End Sub
 
     Private Sub txt_proxy_TextChanged(sender As Object, e As System.EventArgs) Handles txt_proxy.TextChanged
@@ -407,7 +407,7 @@ Partial Public Class AccountingLinkMain
     End Sub
 
     Private Sub txt_proxyPass_TextChanged(sender As Object, e As System.EventArgs) Handles txt_proxyPass.TextChanged
-        common.iniSave("PROXY", "PASS", Crypto.Encrypt(txt_proxyPass.Text, "ENCRYPTION_KEY_PLACEHOLDER"))
+        common.iniSave("PROXY", "PASS", Crypto.Encrypt(txt_proxyPass.Text, "YOUR_ENCRYPTION_KEY"))
     End Sub
 
     Private Sub txt_proxyport_TextChanged(sender As Object, e As System.EventArgs) Handles txt_proxyport.TextChanged

@@ -757,7 +757,7 @@ Partial Public Class AccountingLinkMain
             Dim filePath As String = OpenFileDialog6.FileName.ToString
 
             'get file name
-            Dim fileName As String = Path.GetFileName(filePath)
+            Dim fileName As String = IO.Path.GetFileName(filePath)
 
             Try
                 'Set label to log date

@@ -28,7 +28,7 @@ Partial Public Class AccountingLinkMain
                 txt_talrevo_username.Text = talrevo_user
 
                 Password = regKey.GetValue("E_Pass")
-                talrevo_pass = Crypto.Decrypt(Password, "")
+                talrevo_pass = Crypto.Decrypt(Password, "YOUR_ENCRYPTION_KEY")
                 txt_talrevo_password.Text = talrevo_pass
 
                 Host = regKey.GetValue("E_Host_IP")
@@ -39,7 +39,7 @@ Partial Public Class AccountingLinkMain
                 txt_talrevo_username.Text = talrevo_user
 
                 Password = regKey.GetValue("L_Pass")
-                talrevo_pass = Crypto.Decrypt(Password, "")
+                talrevo_pass = Crypto.Decrypt(Password, "YOUR_ENCRYPTION_KEY")
                 txt_talrevo_password.Text = talrevo_pass
 
                 Host = regKey.GetValue("L_Host_IP")
@@ -57,7 +57,7 @@ Partial Public Class AccountingLinkMain
             txt_myob_username.Text = myob_username
 
             Password = regKey.GetValue("myob_enc_password")
-            myob_password = Crypto.Decrypt(Password, "")
+            myob_password = Crypto.Decrypt(Password, "YOUR_ENCRYPTION_KEY")
             txt_myob_password.Text = myob_password
 
             myob_company_name = regKey.GetValue("myob_company_name")

@@ -87,7 +87,7 @@ Partial Public Class AccountingLinkMain
         Dim line As String
         Dim ini_reader As New System.IO.StreamReader(path & "\burgercranker.ini")
         txttoadd = "Warning: Retrieving settings from Old Settings file" & vbNewLine
-        writeLogToTalreVo("", "Warning", txttoadd, 8, "")
+        common.writeLogToTalreVo("", "Warning", txttoadd, 8, "")
 
         Try
             Do While ini_reader.Peek <> -1
@@ -140,7 +140,7 @@ Partial Public Class AccountingLinkMain
                         Dim found As Int16
                         found = line.IndexOf("=")
                         Password = line.Substring(found + 1)
-                        talrevo_pass = Decrypt(Password, "")
+                        talrevo_pass = Decrypt(Password, "YOUR_ENCRYPTION_KEY")
                         txt_talrevo_password.Text = talrevo_pass
                     End If
                     If InStr(line, "E_Host_IP=") <> 0 Then
@@ -160,7 +160,7 @@ Partial Public Class AccountingLinkMain
                         Dim found As Int16
                         found = line.IndexOf("=")
                         Password = line.Substring(found + 1)
-                        hold_talrevo_pass = Decrypt(Password, "")
+                        hold_talrevo_pass = Decrypt(Password, "YOUR_ENCRYPTION_KEY")
 
                     End If
                     If InStr(line, "L_Host_IP=") <> 0 Then
@@ -181,7 +181,7 @@ Partial Public Class AccountingLinkMain
                         Dim found As Int16
                         found = line.IndexOf("=")
                         Password = line.Substring(found + 1)
-                        talrevo_pass = Decrypt(Password, "")
+                        talrevo_pass = Decrypt(Password, "YOUR_ENCRYPTION_KEY")
                         txt_talrevo_password.Text = talrevo_pass
                     End If
                     If InStr(line, "L_Host_IP=") <> 0 Then
@@ -201,7 +201,7 @@ Partial Public Class AccountingLinkMain
                         Dim found As Int16
                         found = line.IndexOf("=")
                         Password = line.Substring(found + 1)
-                        hold_talrevo_pass = Decrypt(Password, "")
+                        hold_talrevo_pass = Decrypt(Password, "YOUR_ENCRYPTION_KEY")
 
                     End If
                     If InStr(line, "E_Host_IP=") <> 0 Then
@@ -245,7 +245,7 @@ Partial Public Class AccountingLinkMain
                     Dim unencrypted_password As String
 
                     unencrypted_password = line.Substring(found + 1)
-                    myob_password = Decrypt(unencrypted_password, "ENCRYPTION_KEY_PLACEHOLDER")
+                    myob_password = Decrypt(unencrypted_password, "YOUR_ENCRYPTION_KEY")
                     txt_myob_password.Text = myob_password
 
                 End If
@@ -424,7 +424,7 @@ Partial Public Class AccountingLinkMain
         Catch ex As Exception
             MsgBox(ex.Message.ToString)
             Dim ceO As String = "Error Reading Old Settings File: " & ex.Message.ToString
-            writeLogToTalreVo("", "Error", ceO, 0, "")
+            common.writeLogToTalreVo("", "Error", ceO, 0, "")
             Return (0)
         End Try
         ini_reader.Close()
@@ -566,7 +566,7 @@ Partial Public Class AccountingLinkMain
                 lbl_installation_path.Visible = True
                 btn_show_xml_data.Visible = True
                 debug = True
-                iniSave("DEBUG", "ON", "1")
+                common.iniSave("DEBUG", "ON", "1")
                 ShowSQLStatementToolStripMenuItem.Visible = True
             Else
                 cb_testmode.Checked = False
@@ -585,7 +585,7 @@ Partial Public Class AccountingLinkMain
                 lbl_installation_path.Visible = False
                 btn_show_xml_data.Visible = False
                 debug = False
-                iniSave("DEBUG", "ON", "0")
+                common.iniSave("DEBUG", "ON", "0")
                 ShowSQLStatementToolStripMenuItem.Visible = False
                 Try
                     DataTab.TabPages.RemoveAt(4)
@@ -606,7 +606,7 @@ Partial Public Class AccountingLinkMain
             Next
         Catch ex As Exception
             Dim ceO As String = "Error reading the Address width of the Win32 Processor (via Management Object Searcher in winAPI): " & ex.Message
-            writeLogToTalreVo("", "Error", ceO, 0, "")
+            common.writeLogToTalreVo("", "Error", ceO, 0, "")
             Return ""
         End Try
         Return ""

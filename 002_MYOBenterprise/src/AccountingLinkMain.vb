@@ -333,28 +333,8 @@ Partial Public Class AccountingLinkMain
     ''' </summary>
 #Enable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
 
-    Public supplier_count As Integer
-    Public employee_count As Integer
-    Public invoice_count As Integer
-    Public payment_count As Integer
-    Public credit_count As Integer
-    Public supplierInv_count As Integer
     Public supplierInv_lines_count As Integer
-    Public contractorInv_count As Integer
-    Public receipt_count As Integer
-    Public job_count As Integer
-    Public inventory_count As Integer
 
-    Public U_supplier_count As Integer
-    Public U_employee_count As Integer
-    Public U_invoice_count As Integer
-    Public U_payment_count As Integer
-    Public U_credit_count As Integer
-    Public U_supplierInv_count As Integer
-    Public U_contractorInv_count As Integer
-    Public U_receipt_count As Integer
-    Public U_job_count As Integer
-    Public U_inventory_count As Integer
     Public neexport_count As Integer
 
     ''' <summary>

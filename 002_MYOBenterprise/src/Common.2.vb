@@ -270,7 +270,7 @@ Partial Public Class Common
 
                 sw = New StringWriter()
                 Writer = New JsonTextWriter(sw)
-                Writer.Formatting = Formatting.Indented
+                Writer.Formatting = Newtonsoft.Json.Formatting.Indented
 
                 Writer.WriteStartObject()
                 Writer.WritePropertyName("method")

@@ -1,7 +1,6 @@
 Imports System.Collections.Generic
 Imports System.Xml
 Imports System.IO
-Imports Interop.MYOB_ENTERPRISE_Client
 Imports System.Linq
 Imports IniParser
 Imports System.Net

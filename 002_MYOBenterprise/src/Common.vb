@@ -374,7 +374,7 @@ Partial Public Class Common
             Dim sbrq As StringBuilder = New StringBuilder()
 
             Dim jwrq As New JsonTextWriter(sw)
-            jwrq.Formatting = Formatting.Indented
+            jwrq.Formatting = Newtonsoft.Json.Formatting.Indented
             'open document and populate
             jwrq.WriteStartObject()
             jwrq.WritePropertyName("method")

@@ -316,19 +316,19 @@ Partial Public Class Search_Data
 
                         Dim output As String = ""
 
-                        output = "('','" & fix_sql(remove_tags(invoice.MailAddress.Replace(vbCrLf, " "), False)) & "'" & ",'" & fix_sql(remove_tags(invoice.MailSuburb, False)) & "','" & fix_sql(remove_tags(invoice.MailState, False)) & " " & fix_sql(remove_tags(invoice.MailPostcode, False)) & "','" & fix_sql(remove_tags(invoice.MailCountry, False)) & "','" & fix_sql(invoiceamount) & "','" & fix_sql(remove_tags(invoice.AccRecInvoiceNo, False)) & "','" & fix_sql(invoice.DateIssued) & "','" & fix_sql(remove_tags(Department.InvoiceDescription, False)) & "','" & fix_sql(Department.AccountNo) & "','" & fix_sql(Department.AmountExTax) & "','" & fix_sql(Department.AmountIncTax) & "'"
+                        output = "('','" & common.fix_sql(common.remove_tags(invoice.MailAddress.Replace(vbCrLf, " "), False)) & "'" & ",'" & common.fix_sql(common.remove_tags(invoice.MailSuburb, False)) & "','" & common.fix_sql(common.remove_tags(invoice.MailState, False)) & " " & common.fix_sql(common.remove_tags(invoice.MailPostcode, False)) & "','" & common.fix_sql(common.remove_tags(invoice.MailCountry, False)) & "','" & common.fix_sql(invoiceamount) & "','" & common.fix_sql(common.remove_tags(invoice.AccRecInvoiceNo, False)) & "','" & common.fix_sql(invoice.DateIssued) & "','" & common.fix_sql(common.remove_tags(Department.InvoiceDescription, False)) & "','" & common.fix_sql(Department.AccountNo) & "','" & common.fix_sql(Department.AmountExTax) & "','" & common.fix_sql(Department.AmountIncTax) & "'"
 
                         If AccountingLinkMain.newGenODBC = False Then
-                            output += ",'" & fix_sql(CStr(Department.GSTAmount)) & "','" & fix_sql(DeliveryStatus) & "'"
+                            output += ",'" & common.fix_sql(CStr(Department.GSTAmount)) & "','" & common.fix_sql(DeliveryStatus) & "'"
                         End If
-                        output += ",'" & fix_sql(PaymentTerm.Item("PaymentIsDue")) & "','" & fix_sql(PaymentTerm.Item("BalanceDueDays")) & "','" & fix_sql(remove_tags(invoice.OrderNo, False)) & "','" & fix_sql(remove_tags(salespersonName, False)) & "','" & fix_sql(Department.JobNo) & "','" & fix_sql(txCreditNumber) & "','" & fix_sql(txOrderNumber) & "','" & fix_sql(PercentMonthlyCharge) & "','" & fix_sql(SaleStatus) & "','" & fix_sql("CLI" & invoice.AccRecContactID)
+                        output += ",'" & common.fix_sql(PaymentTerm.Item("PaymentIsDue")) & "','" & common.fix_sql(PaymentTerm.Item("BalanceDueDays")) & "','" & common.fix_sql(common.remove_tags(invoice.OrderNo, False)) & "','" & common.fix_sql(common.remove_tags(salespersonName, False)) & "','" & common.fix_sql(Department.JobNo) & "','" & common.fix_sql(txCreditNumber) & "','" & common.fix_sql(txOrderNumber) & "','" & common.fix_sql(PercentMonthlyCharge) & "','" & common.fix_sql(SaleStatus) & "','" & common.fix_sql("CLI" & invoice.AccRecContactID)
                         If AccountingLinkMain.cb_cat_tracking.Checked = True Then
-                            output += "','" & fix_sql(invoice.Category)
+                            output += "','" & common.fix_sql(invoice.Category)
                         End If
                         If AccountingLinkMain.cb_multiple_currencies.Checked Then
-                            output += "','" & fix_sql(invoice.Currency) & "','" & fix_sql(invoice.ExchangeRate)
+                            output += "','" & common.fix_sql(invoice.Currency) & "','" & common.fix_sql(invoice.ExchangeRate)
                         End If
-                        output += "','" & fix_sql(Department.TaxCode) & "')"
+                        output += "','" & common.fix_sql(Department.TaxCode) & "')"
                         total.Add(output)
 
                         If AccountingLinkMain.V11 = False Then

@@ -6,7 +6,7 @@ Partial Public Class Search_Data
     Inherits System.Windows.Forms.Form
 
     Sub process_payments_v11(paymentData As IList(Of PaymentResult))
-        If AccountingLinkMain.debug Then write_debug("Start Process Payments")
+        If AccountingLinkMain.debug Then common.write_debug("Start Process Payments")
         Dim ii As Integer = 0
         If paymentData.Count > 0 Then
             For Each r As PaymentResult In paymentData
@@ -24,25 +24,25 @@ Partial Public Class Search_Data
                 Dim errorString As String = ""
                 If r.AccountNo = "" Then
                     AccountingLinkMain.txttoadd = "Payment (" & r.AccRecPaymentNo & ") Account Number is empty"
-                    writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                    common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                     isError = True
                     errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                 End If
                 If Not r.AccountNo.Contains("-") And r.AccountNo <> "" Then
                     AccountingLinkMain.txttoadd = "Payment (" & r.AccRecPaymentNo & ") Account Number (" & r.AccountNo & ") not valid.  Must contian '-' seperator."
-                    writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                    common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                     isError = True
                     errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                 End If
                 If r.DateIssued = "" Then
                     AccountingLinkMain.txttoadd = "Payment (" & r.AccRecPaymentNo & ") Date Issued is empty"
-                    writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                    common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                     isError = True
                     errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                 End If
                 If r.PaymentMethod = "" Then
                     AccountingLinkMain.txttoadd = "Payment (" & r.AccRecPaymentNo & ") Payment Method is empty"
-                    writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                    common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                     isError = True
                     errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                 End If
@@ -111,13 +111,13 @@ Partial Public Class Search_Data
                                     errorString = ""
                                     If rv.AccountNo = "" Then
                                         AccountingLinkMain.txttoadd = "Finance Charge Account Number is empty"
-                                        writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                                        common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                                         isError = True
                                         errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                                     End If
                                     If rv.AccountNo <> "" And Not rv.AccountNo.Contains("-") Then
                                         AccountingLinkMain.txttoadd = "Finance Charge Account Number (" & rv.AccountNo & ") is invalid.  Account number should have a '-' sperator in it."
-                                        writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                                        common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                                         isError = True
                                         errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                                     End If
@@ -144,13 +144,13 @@ Partial Public Class Search_Data
                                     End If
                                     rv.Category = AccountingLinkMain.tb_financeChargeCategory.Text
                                     finance_data_to_insert = ""
-                                    finance_data_to_insert = "('" & "CLI" & fix_sql(r.AccRecContactID) & "','1'" & ",'FC" & common.fix_sql(common.remove_tags(r.AccRecPaymentNo.Replace("CR", ""), False)) & "','" & common.fix_sql(r.DateIssued) & "','" & "Finance Charge on Payment " & common.fix_sql(r.AccRecPaymentNo) & "','" & common.fix_sql(rv.AccountNo.Replace("-", "")) & "','" & fix_sql(rv.Category) & "','" & fix_sql(rv.AmountExTax) & "','" & fix_sql(rv.AmountIncTax) & "'"
-                                    If AccountingLinkMain.newGenODBC = False Then finance_data_to_insert &= ",'" & fix_sql(rv.TaxAmount) & "','I'"
+                                    finance_data_to_insert = "('" & "CLI" & common.fix_sql(r.AccRecContactID) & "','1'" & ",'FC" & common.fix_sql(common.remove_tags(r.AccRecPaymentNo.Replace("CR", ""), False)) & "','" & common.fix_sql(r.DateIssued) & "','" & "Finance Charge on Payment " & common.fix_sql(r.AccRecPaymentNo) & "','" & common.fix_sql(rv.AccountNo.Replace("-", "")) & "','" & common.fix_sql(rv.Category) & "','" & common.fix_sql(rv.AmountExTax) & "','" & common.fix_sql(rv.AmountIncTax) & "'"
+                                    If AccountingLinkMain.newGenODBC = False Then finance_data_to_insert &= ",'" & common.fix_sql(rv.TaxAmount) & "','I'"
                                     finance_data_to_insert &= ",'0','0'"
                                     If AccountingLinkMain.cb_multiple_currencies.Checked Then
                                         finance_data_to_insert &= ",'" & common.fix_sql(common.remove_tags(r.Currency, False)) & "','" & common.fix_sql(r.ExchangeRate) & "'"
                                     End If
-                                    finance_data_to_insert &= ",'" & fix_sql(rv.TaxCode) & "')"
+                                    finance_data_to_insert &= ",'" & common.fix_sql(rv.TaxCode) & "')"
                                     collect_data1.Add(finance_data_to_insert)
                                 Next
                                 If isError Then
@@ -169,13 +169,13 @@ Partial Public Class Search_Data
                             errorString = ""
                             If r.FinanceAccountNo = "" Then
                                 AccountingLinkMain.txttoadd = "Finance Charge Account Number is empty"
-                                writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                                common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                                 isError = True
                                 errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                             End If
                             If r.FinanceAccountNo <> "" And Not r.FinanceAccountNo.Contains("-") Then
                                 AccountingLinkMain.txttoadd = "Finance Charge Account Number (" & r.FinanceAccountNo & ") is invalid.  Account number should have a '-' sperator in it."
-                                writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
+                                common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
                                 isError = True
                                 errorString = errorString & AccountingLinkMain.txttoadd & vbCrLf
                             End If
@@ -205,13 +205,13 @@ Partial Public Class Search_Data
                                 End If
                                 rv.Category = AccountingLinkMain.tb_financeChargeCategory.Text
                                 finance_data_to_insert = ""
-                                finance_data_to_insert = "('" & "CLI" & fix_sql(r.AccRecContactID) & "','1'" & ",'FC" & common.fix_sql(common.remove_tags(r.AccRecPaymentNo.Replace("CR", ""), False)) & "','" & common.fix_sql(r.DateIssued) & "','" & "Finance Charge on Payment " & common.fix_sql(r.AccRecPaymentNo) & "','" & common.fix_sql(r.FinanceAccountNo.Replace("-", "")) & "','" & fix_sql(rv.Category) & "','" & fix_sql(rv.AmountExTax) & "','" & fix_sql(rv.AmountIncTax) & "'"
-                                If AccountingLinkMain.newGenODBC = False Then finance_data_to_insert &= ",'" & fix_sql(rv.TaxAmount) & "','I'"
+                                finance_data_to_insert = "('" & "CLI" & common.fix_sql(r.AccRecContactID) & "','1'" & ",'FC" & common.fix_sql(common.remove_tags(r.AccRecPaymentNo.Replace("CR", ""), False)) & "','" & common.fix_sql(r.DateIssued) & "','" & "Finance Charge on Payment " & common.fix_sql(r.AccRecPaymentNo) & "','" & common.fix_sql(r.FinanceAccountNo.Replace("-", "")) & "','" & common.fix_sql(rv.Category) & "','" & common.fix_sql(rv.AmountExTax) & "','" & common.fix_sql(rv.AmountIncTax) & "'"
+                                If AccountingLinkMain.newGenODBC = False Then finance_data_to_insert &= ",'" & common.fix_sql(rv.TaxAmount) & "','I'"
                                 finance_data_to_insert &= ",'0','0'"
                                 If AccountingLinkMain.cb_multiple_currencies.Checked Then
                                     finance_data_to_insert &= ",'" & common.fix_sql(common.remove_tags(r.Currency, False)) & "','" & common.fix_sql(r.ExchangeRate) & "'"
                                 End If
-                                finance_data_to_insert &= ",'" & fix_sql(rv.TaxCode) & "')"
+                                finance_data_to_insert &= ",'" & common.fix_sql(rv.TaxCode) & "')"
                                 collect_data1.Add(finance_data_to_insert)
                             Next
                             If isError Then

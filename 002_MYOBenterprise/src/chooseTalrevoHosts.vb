@@ -61,7 +61,7 @@ Public Class chooseTalrevoHosts
 
         'get a list of all HOST ID's in current ini file
         If AccountingLinkMain.parsedData.Sections.ContainsSection("HOSTS") Then
-            For Each KeyData As IniParser.KeyData In AccountingLinkMain.parsedData("HOSTS")
+            For Each KeyData As IniParser.Model.KeyData In AccountingLinkMain.parsedData("HOSTS")
                 If Not idArray.Contains(KeyData.KeyName) Then
                     idArray.Add(KeyData.KeyName)
                 End If
@@ -95,7 +95,7 @@ Public Class chooseTalrevoHosts
         Dim streamlineHostArray As New ArrayList
 
         If AccountingLinkMain.parsedData.Sections.ContainsSection("HOSTS") Then
-            For Each KeyData As IniParser.KeyData In AccountingLinkMain.parsedData("HOSTS")
+            For Each KeyData As IniParser.Model.KeyData In AccountingLinkMain.parsedData("HOSTS")
 
                 ' Hosts fall into three groups by TYPES value: 0, 1 to 3, and 4 and above.
                 ' Duplicate names are checked only within the group of the new host's type.
@@ -191,7 +191,7 @@ Public Class chooseTalrevoHosts
                     'parse success!
                     common.iniSave("HOSTS", newHostID, newHostName)
                     common.iniSave("USERNAMES", newHostID, newUsername)
-                    common.iniSave("PASSWORDS", newHostID, Crypto.Encrypt(newPassword, "ENCRYPTION_KEY_PLACEHOLDER"))
+                    common.iniSave("PASSWORDS", newHostID, Crypto.Encrypt(newPassword, "YOUR_ENCRYPTION_KEY"))
                     common.iniSave("TYPES", newHostID, hostType)
 
                 End If
@@ -243,7 +243,7 @@ Public Class chooseTalrevoHosts
         End If
 
         If AccountingLinkMain.parsedData.Sections.ContainsSection("HOSTS") Then
-            For Each KeyData As IniParser.KeyData In AccountingLinkMain.parsedData("HOSTS")
+            For Each KeyData As IniParser.Model.KeyData In AccountingLinkMain.parsedData("HOSTS")
                 Dim newType As String = ""
                 ' Only types 0 to 3 get a label; any other value leaves Type blank.
                 Select Case AccountingLinkMain.parsedData("TYPES")(KeyData.KeyName)
@@ -282,7 +282,7 @@ Public Class chooseTalrevoHosts
                 editHost.txt_username.Text = common.iniLoad("USERNAMES", hostID)
                 ' Must use the same key as the Crypto.Encrypt call used when adding, or the
                 ' password cannot be read back.
-                editHost.txt_password.Text = Crypto.Decrypt(common.iniLoad("PASSWORDS", hostID), "ENCRYPTION_KEY_PLACEHOLDER")
+                editHost.txt_password.Text = Crypto.Decrypt(common.iniLoad("PASSWORDS", hostID), "YOUR_ENCRYPTION_KEY")
                 editHost.Show()
             End If
 

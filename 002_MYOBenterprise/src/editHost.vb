@@ -9,7 +9,7 @@ Public Class editHost
         ' encrypted password share the same key.
         Me.common.iniSave("HOSTS", Me.txt_hostID.Text, Me.txt_host.Text)
         Me.common.iniSave("USERNAMES", Me.txt_hostID.Text, Me.txt_username.Text)
-        Me.common.iniSave("PASSWORDS", Me.txt_hostID.Text, Crypto.Encrypt(Me.txt_password.Text, "<ENCRYPTION_KEY>"))
+        Me.common.iniSave("PASSWORDS", Me.txt_hostID.Text, Crypto.Encrypt(Me.txt_password.Text, "YOUR_ENCRYPTION_KEY"))
         chooseTalrevoHosts.loadHosts()
         Me.Close()
 

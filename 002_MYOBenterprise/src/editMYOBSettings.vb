@@ -7,7 +7,7 @@ Public Class editMYOBSettings
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btn_save.Click
         Me.common.iniSave("MYOB", "MYOB_UN", Me.txt_myob_username.Text)
         ' Only the encrypted form of the password is written to the settings file.
-        Me.common.iniSave("MYOB", "MYOB_PASS", Crypto.Encrypt(Me.txt_myob_password.Text, "<ENCRYPTION_KEY>"))
+        Me.common.iniSave("MYOB", "MYOB_PASS", Crypto.Encrypt(Me.txt_myob_password.Text, "YOUR_ENCRYPTION_KEY"))
         Me.common.iniSave("MYOB", "MYOB_DATAFILE", Me.txt_location_of_data_file.Text)
         Me.common.iniSave("MYOB", "MYOB_EXE", Me.txt_location_of_program_file.Text)
         Me.Close()
