@@ -416,7 +416,7 @@ Partial Public Class AccountingLinkMain
         Return MYOBEmployeesList
     End Function
 
-    Public Function doClientImportIntosimPRO(ByVal thisCustomer As MYOBCustomer, ByVal v11WebAddress As String, ByRef totalCustomersExported As Integer)
+    Public Function doClientImportIntosimPRO(ByVal thisCustomer As MYOBCustomer, ByVal v11WebAddress As String, ByRef totalCustomersExported As Integer, Optional ByVal updateID As String = "")
         Dim customerRequest As WebRequest
         Dim webCredentials As NetworkCredential
 
@@ -433,11 +433,15 @@ Partial Public Class AccountingLinkMain
             jsonWriter.Formatting = Newtonsoft.Json.Formatting.Indented
             jsonWriter.WriteStartObject()
             jsonWriter.WritePropertyName("method")
-            jsonWriter.WriteValue("CustomerInsert")
+            jsonWriter.WriteValue(If(updateID = "", "CustomerInsert", "CustomerUpdate"))
             jsonWriter.WritePropertyName("params")
             jsonWriter.WriteStartObject()
             jsonWriter.WritePropertyName("CompanyID")
             jsonWriter.WriteValue(CInt(company_ID))
+            If updateID <> "" Then
+                jsonWriter.WritePropertyName("CustomerID")
+                jsonWriter.WriteValue(CInt(updateID))
+            End If
 
             'Customer stuff
             jsonWriter.WritePropertyName("CustomerDetails")

@@ -107,6 +107,7 @@ Partial Public Class AccountingLinkMain
                         ' Logged as exported in test mode too, because test mode does not stop the
                         ' posting.
                         common.writeLogToTalreVo(record_number, "Inventory Journal", "Exported", 1, "")
+                        inv_journal_track &= record_number & "|"
                         If debug = True Then common.write_debug("SQL Connection #4 Closed")
 
 
@@ -528,6 +529,35 @@ Partial Public Class AccountingLinkMain
         ' Runs once after the loop, including when the stop request ended it early.
         save_inv_journal()
         common.writeLogToTalreVo("", "Info", "Finished sending Inventory Journals at " & Now.ToString, 9, "")
+    End Sub
+
+    ''' <summary>
+    ''' Returns "yes" when MYOB already holds a general journal with this number, else "no". Like
+    ''' check_for_dupes, a failed check is logged and answered "no".
+    ''' </summary>
+    Public Function journal_dupe_check(ByVal journal_number As String)
+        MYOBConnectionDupCheck.ConnectionString = myobCS("")
+        Try
+            MYOBConnectionDupCheck.Open()
+            Dim SqlComm As New OdbcCommand("select GeneralJournalID from GeneralJournals where GeneralJournalNumber = ?", MYOBConnectionDupCheck)
+            SqlComm.Parameters.AddWithValue("@GeneralJournalNumber", journal_number)
+            Dim found As Boolean = SqlComm.ExecuteReader().Read()
+            MYOBConnectionDupCheck.Close()
+            Return If(found, "yes", "no")
+        Catch ex As Exception
+            common.writeLogToTalreVo(journal_number, "Inventory Journal", "Duplicate Check for Journal " & journal_number & " failed.  This may create a duplicate record in MYOB." & vbCrLf & "Exception Error Message: " & vbCrLf & ex.Message, 2, "")
+            MYOBConnectionDupCheck.Close()
+            Return "no"
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Keeps the numbers of the journals this post exported (inv_journal_track) in the INI as
+    ''' INVENTORY/JOURNALS, then starts a new track.
+    ''' </summary>
+    Public Sub save_inv_journal()
+        If inv_journal_track <> "" Then common.iniSave("INVENTORY", "JOURNALS", inv_journal_track)
+        inv_journal_track = ""
     End Sub
 
 End Class

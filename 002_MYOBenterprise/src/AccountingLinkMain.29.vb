@@ -358,4 +358,13 @@ Partial Public Class AccountingLinkMain
         Return True
 
     End Function
+    ''' <summary>
+    ''' Called with True once every row is ticked and with False when the ticks are changed by hand
+    ''' (the header untick or a single row). Either way the "selected of total" labels are counted
+    ''' again, so they follow the ticks.
+    ''' </summary>
+    Public Sub toggle_selectall_selectindivdual(ByVal selectAll As Boolean)
+        count_datagrid(True)
+    End Sub
+
 End Class

@@ -556,6 +556,46 @@ Partial Public Class AccountingLinkMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Sends each active MYOB customer that talreVo holds under the same name back to talreVo as an
+    ''' update of that client, and writes each outcome to the update log in settingsPath.
+    ''' </summary>
+    Public Sub update_clients_from_myob()
+        Dim updated As Integer = 0
+        Dim cardIDs As IList(Of NewCardInfo) = New List(Of NewCardInfo)
+        Dim logName As String = settingsPath & "\talreVo_to_MYOB_updatelog" & If(cb_talrevo_company.Items.Count > 0, cb_talrevo_company.SelectedText.Replace(" ", "_"), "") & ".txt"
+        Dim Customers As IList(Of MYOBCustomer)
+        Try
+            m_objOdbcConn.ConnectionString = myobCS("")
+            m_objOdbcConn.Open()
+            Customers = getMYOBCLients(m_objOdbcConn, cardIDs)
+        Catch ex As Exception
+            common.writeLogToTalreVo("", "Error getting Clients from MYOB", ex.Message, 0, "")
+            Exit Sub
+        Finally
+            m_objOdbcConn.Close()
+        End Try
+        For Each thisClient As MYOBCustomer In Customers
+            Dim line As String = thisClient.Name
+            Try
+                Dim talreVoID As String = searchClient(thisClient)
+                If talreVoID = "" Then
+                    line &= " - not found in talreVo"
+                Else
+                    doClientImportIntosimPRO(thisClient, webaddress & "/api/?input=json", updated, talreVoID)
+                    line &= " - updated"
+                End If
+            Catch ex As Exception
+                line &= " - failed: " & ex.Message
+            End Try
+            lbl_import_status.Text = "Updating Customer " & thisClient.Name
+            initial_import_progress.AppendText(line & vbNewLine)
+            File.AppendAllText(logName, line & vbNewLine)
+            Application.DoEvents()
+        Next
+        import_string &= updated & " Clients updated in talreVo" & vbNewLine
+    End Sub
+
     Private Sub btn_viewDataOptions_Click(sender As System.Object, e As System.EventArgs) Handles btn_viewDataOptions.Click
         viewDataTabOptions.Show()
     End Sub

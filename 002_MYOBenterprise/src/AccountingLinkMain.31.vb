@@ -787,4 +787,21 @@ Partial Public Class AccountingLinkMain
 
     End Sub
 
+    ''' <summary>
+    ''' True locks the program after an initial import until the Card IDs are imported into MYOB:
+    ''' the Setup tab shows panel_import with the lock-down text and button7, and the other tabs are
+    ''' disabled. False undoes it. The state is kept in the INI as VERSION/LOCKDOWN.
+    ''' </summary>
+    Public Sub LockMeDown(ByVal lockIt As Boolean)
+        lockdown = lockIt
+        panel_import.Visible = lockIt
+        lbl_initial_import_lockdown.Visible = lockIt
+        button7.Visible = lockIt
+        For Each page As TabPage In DataTab.TabPages
+            If page IsNot tabSetup Then page.Enabled = Not lockIt
+        Next
+        If lockIt Then DataTab.SelectedTab = tabSetup
+        common.iniSave("VERSION", "LOCKDOWN", lockIt.ToString.ToLower)
+    End Sub
+
 End Class

@@ -324,4 +324,21 @@ Public Class chooseTalrevoHosts
         common.fillMultiHostDropdown()
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' Tests the host stored under hostID (HOSTS, USERNAMES, PASSWORDS, TYPES) with its own
+    ''' username and password: True when talreVo answers its version check.
+    ''' </summary>
+    Function testHost(ByVal hostID As String) As Boolean
+        Dim host As String = common.iniLoad("HOSTS", hostID)
+        If common.iniLoad("TYPES", hostID) <> "E" Then host = AccountingLinkMain.simPROstreamline_webaddress
+        Try
+            Dim talreVo As New sellaRio.connection(common.iniLoad("USERNAMES", hostID), Crypto.Decrypt(common.iniLoad("PASSWORDS", hostID), "YOUR_ENCRYPTION_KEY"), host.Replace("https://", ""))
+            talreVo.establishConnection()
+            Return True
+        Catch ex As Exception
+            common.writeLogToTalreVo("", "Error", "talreVo Host Test failed: " & ex.Message, 0, "")
+            Return False
+        End Try
+    End Function
 End Class
