@@ -187,6 +187,81 @@ Partial Public Class AccountingLinkMain
         InitializeComponent()
     End Sub
 
+    ''' <summary>
+    ''' Sets the paths and the request-name tables, creates or loads the INI settings, runs the
+    ''' first-run wizard and the migration of legacy settings, fills the host list and the saved
+    ''' settings, restores the lock-down, then checks for an update and the server's alert message.
+    ''' </summary>
+    Private Sub AccountingLinkMain_Load(sender As Object, e As EventArgs) Handles Me.Load
+        AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf common.UnhandledExceptionEventRaised
+        path = common.get_path()
+        CheckBox2_CheckedChanged_2(cb_roaming, e)
+        Log_file_Dir = settingsPath & "\Logs\"
+        IO.Directory.CreateDirectory(Log_file_Dir)
+        is64BitProcess = Environment.Is64BitProcess
+        is64BitOperatingSystem = Environment.Is64BitOperatingSystem
+        TempTab = tabAdvanced
+        DataTab.TabPages.Remove(TempTab)
+        Me.Text = "MYOB Accounting Link - Version " & LargeRevision & "." & SmallRevision
+        lbl_version_main.Text = "Version: " & LargeRevision & "." & SmallRevision
+
+        ' Each kind of record as the loads and searches name it, its v11 command prefix and its v10 request.
+        For Each request As String() In {
+                New String() {"Clients", "AccRecContact", "RequestClients"},
+                New String() {"Suppliers", "AccPayContact", "RequestSuppliers"},
+                New String() {"Employees", "Employee", "RequestEmployees"},
+                New String() {"Contractors", "AccPayContact", "RequestContractors"},
+                New String() {"Jobs", "Job", "RequestJobs"},
+                New String() {"Invoices", "AccRecInvoice", "RequestClientInvoices"},
+                New String() {"Payments", "AccRecPayment", "RequestClientPayments"},
+                New String() {"Supplier Invoices", "AccPayInvoice", "RequestSupplierInvoices"},
+                New String() {"Contractor Invoices", "AccPayInvoice", "RequestContractorInvoices"},
+                New String() {"Supplier Credits", "AccPayInvoice", "RequestSupplierCredits"},
+                New String() {"Inventory Journals", "InventoryJournal", "RequestInventoryJournals"}}
+            v11TranslateCommands.Add(request(0), request(1))
+            xmlRequests.Add(request(0), request(2))
+        Next
+        ' The ODBC drivers myobCS knows, with their country.
+        For Each driver As String In {"MYOB_ODBC|AU", "MYOB_ODBC_AU7|AU", "MYOAU0801|AU", "MYOAU0901|AU", "MYOAU1001|AU", "MYONZ0801|NZ", "MYONZ0901|NZ", "MYOB_AccountRight_2011|AU"}
+            SupportedODBCDrivers.Add(driver.Split("|"c)(0), driver.Split("|"c)(1))
+            sb_forceODBCVersion.Items.Add(driver.Split("|"c)(0))
+        Next
+
+        If IO.File.Exists(settingsPath & "\" & settingsFileName) Then
+            parsedData = parser.LoadFile(settingsPath & "\" & settingsFileName)
+        Else
+            parsedData = New IniData()
+            buildBlankIniFile()
+        End If
+        If Not common.checkRunOnce() Then run_setup_wizard()
+
+        If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\talreVo_MYOB_AL") IsNot Nothing Then loadRegistrySettings()
+        If IO.File.Exists(path & "\burgercranker.ini") Then process_ini_file()
+        clean_program_files()
+        clean_old_files()
+        check_exe_name()
+        rename_ini_old()
+        rename_multicompany_old()
+        check_dependant_files()
+
+        parsedData = parser.LoadFile(settingsPath & "\" & settingsFileName)
+        debug = common.iniLoad("DEBUG", "ON") = "1"
+        If parsedData.Sections.ContainsSection("HOSTS") AndAlso parsedData("HOSTS").Count > 0 Then common.fillMultiHostDropdown()
+        read_talrevo_MYOB_settings(True, False, True)
+        If common.iniLoad("VERSION", "LOCKDOWN") = "true" Then LockMeDown(True)
+
+        If autoupdate_required() Then Auto_Update()
+        showAlertBox()
+    End Sub
+
+    ''' <summary>
+    ''' A close that no exit button asked for (the window's close box) saves the settings as the
+    ''' exit buttons do.
+    ''' </summary>
+    Private Sub AccountingLinkMain_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        If Not doClose Then save_talrevoMYOBsettings(True)
+    End Sub
+
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -261,41 +261,6 @@ Partial Public Class AccountingLinkMain
     ''' </summary>
 #Enable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
 
-#Disable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
-    ''' <summary>
-    ''' Reference for FindWindow API
-    ''' </summary>
-#Enable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
-    ''' <summary>
-    ''' FindWindowA is the ANSI form, so both strings are marshalled as ANSI. Passing Nothing for
-    ''' either argument matches any class or any title. The result is zero when no top-level window
-    ''' matches.
-    ''' </summary>
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" _
-    (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
-
-#Disable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
-    ''' <summary>
-    ''' Reference for GetWindow API
-    ''' </summary>
-#Enable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
-    ''' <summary>
-    ''' The result is zero when the window has nothing in the relation that wCmd asks for.
-    ''' </summary>
-    Private Declare Function GetWindow Lib "user32" (ByVal hwnd As Integer, ByVal wCmd As Integer) As Integer
-
-#Disable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
-    ''' <summary>
-    ''' Reference for SendMessage API
-    ''' </summary>
-#Enable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
-    ''' <summary>
-    ''' SendMessageA waits until the target window's procedure has handled the message, then returns
-    ''' that procedure's result.
-    ''' </summary>
-    Declare Function SendMessage Lib "user32" Alias "SendMessageA" _
-    (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, _
-    ByVal lParam As Integer) As Integer
 
 #Enable Warning BC42301 ' XML comment block is not well-formed XML: Strings must be delimited by quotation marks.
     ''' <summary>

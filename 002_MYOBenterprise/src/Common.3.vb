@@ -326,6 +326,7 @@ Partial Public Class Common
                 theHost = keyData.Value
             Next
         End If
+        AccountingLinkMain.isMultiHost = AccountingLinkMain.cb_hosts.Items.Count > 1
         AccountingLinkMain.cb_hosts.SelectedIndex = 0
 
         AccountingLinkMain.cb_hosts.SelectedIndex = AccountingLinkMain.hostKeys.IndexOf(AccountingLinkMain.parsedData.Item("LOGIN").Item("HOSTID"))

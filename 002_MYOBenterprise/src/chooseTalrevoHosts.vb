@@ -10,15 +10,6 @@ Public Class chooseTalrevoHosts
     Public Const GW_CHILD As Integer = 5
     Dim returnedPW As String
 
-    Private Declare Function FindWindow Lib "user32" Alias _
-        "FindWindowA" (ByVal lpClassName As String, ByVal _
-        lpWindowName As String) As Integer
-
-    Private Declare Function GetWindow Lib "user32" Alias _
-         "GetWindow" (ByVal hwnd As Integer, ByVal wCmd As _
-         Integer) As Integer
-
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         MyBase.WndProc(m)
