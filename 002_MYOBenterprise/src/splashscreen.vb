@@ -5,8 +5,8 @@
 Public Class splashscreen
     Inherits System.Windows.Forms.Form
 
-    Public Shared ReadOnly LargeRevision As String = CStr(My.Application.Info.Version.Major)
-    Public Shared ReadOnly SmallRevision As String = CStr(My.Application.Info.Version.Minor)
+    Public Shared ReadOnly LargeRevision As String = CStr(GetType(splashscreen).Assembly.GetName().Version.Major)
+    Public Shared ReadOnly SmallRevision As String = CStr(GetType(splashscreen).Assembly.GetName().Version.Minor)
 
     Public Sub New()
         Me.FormBorderStyle = FormBorderStyle.None

@@ -1,0 +1,68 @@
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' Runs the program's own forms on a UI thread of their own (so each run gets new default form
+''' instances) with a settings folder of its own, and answers the modal windows they open by title.
+''' A window with no answer is closed with Cancel; every window seen is kept in Seen.
+''' </summary>
+Public Class Gui
+    Public ReadOnly Answers As New Dictionary(Of String, Action(Of Form))
+    Public ReadOnly Seen As New List(Of String)
+    Public ReadOnly SettingsFolder As String
+
+    Public Sub New()
+        Dim dataHome = Path.Combine(Path.GetTempPath(), "gui_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dataHome)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", dataHome)
+        SettingsFolder = Path.Combine(dataHome, "talreVo")
+    End Sub
+
+    ''' <summary>Types text into the window's text box and presses OK.</summary>
+    Public Shared Function Type(text As String) As Action(Of Form)
+        Return Sub(f)
+                   f.Controls.OfType(Of TextBox)().First().Text = text
+                   f.DialogResult = DialogResult.OK
+               End Sub
+    End Function
+
+    Public Shared ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
+
+    Public Sub Run(body As Action)
+        Dim failure As Exception = Nothing
+        Dim ui As New Thread(Sub()
+                                 Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                                 AddHandler timer.Tick, Sub() answerOpenForms()
+                                 timer.Start()
+                                 Try
+                                     body()
+                                 Catch ex As Exception
+                                     failure = ex
+                                 End Try
+                                 timer.Stop()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                     f.Dispose()
+                                 Next
+                             End Sub)
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.Start()
+        If Not ui.Join(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("The form did not finish; windows seen: " & String.Join(" / ", Seen))
+        If failure IsNot Nothing Then Throw New Exception(failure.Message & " (windows seen: " & String.Join(" / ", Seen) & ")", failure)
+    End Sub
+
+    Private Sub answerOpenForms()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not f.Modal OrElse Not f.Visible OrElse f.Tag Is Me Then Continue For
+            f.Tag = Me
+            Dim message = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Seen.Add(f.Text & If(message Is Nothing, "", ": " & CStr(message.GetValue(f))))
+            Dim answer = Answers.FirstOrDefault(Function(a) f.Text.StartsWith(a.Key)).Value
+            If answer Is Nothing Then f.DialogResult = DialogResult.Cancel Else answer(f)
+        Next
+    End Sub
+End Class
+
+''' <summary>The tests that open the program's forms run one at a time (they share XDG_DATA_HOME).</summary>
+<CollectionDefinition("gui", DisableParallelization:=True)>
+Public Class GuiCollection
+End Class

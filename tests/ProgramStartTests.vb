@@ -1,0 +1,112 @@
+Imports System.Windows.Forms
+Imports MYOBenterprise
+
+<Collection("gui")>
+Public Class ProgramStartTests
+
+    Private Const Key As String = "YOUR_ENCRYPTION_KEY"
+
+    Private Shared Function mainForm() As AccountingLinkMain
+        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
+    End Function
+
+    Private Shared Function settingsFile(gui As Gui) As String
+        Return File.ReadAllText(Path.Combine(gui.SettingsFolder, "myobSettings.ini"))
+    End Function
+
+    <Fact>
+    Public Sub MainFormIsCreatedWithItsFiveTabsAndTheirControlsPlaced()
+        Dim gui As New Gui()
+        gui.Run(Sub()
+                    Dim form As New AccountingLinkMain()
+                    Assert.Equal(5, form.DataTab.TabPages.Count)
+                    Assert.All(form.DataTab.TabPages.Cast(Of TabPage)(), Sub(page) Assert.NotEqual("", page.Text))
+                    Assert.Same(form.tabViewData, form.dgv_view_data.Parent)
+                    Assert.Same(form.tabHistory, form.txt_history.Parent)
+                    Assert.Same(form.tabSetup, form.panel_import.Parent)
+                    Assert.Same(form.ContextMenuStrip1, form.dgv_view_data.ContextMenuStrip)
+                    Assert.Equal(6, form.cb_history_filter.Items.Count)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FirstStartCreatesTheSettingsAndSavesTheWizardsAnswers()
+        Dim gui As New Gui()
+        Dim passwordMasked As Boolean
+        gui.Answers("Select talreVo Edition") = Gui.Ok
+        gui.Answers("Enter the hostname") = Gui.Type("https://localhost/staff/")
+        gui.Answers("Please enter your talreVo username") = Gui.Type("apiuser")
+        gui.Answers("Please enter your talreVo password") = Sub(f)
+                                                                 passwordMasked = f.Controls.OfType(Of TextBox)().First().PasswordChar = "*"c
+                                                                 Gui.Type("secret")(f)
+                                                             End Sub
+        gui.Answers("Please enter your MYOB username") = Gui.Type("Administrator")
+        gui.Answers("Please enter your MYOB password") = Gui.Type("myobpass")
+        gui.Run(Sub()
+                    mainForm().Show()
+                    Assert.Equal("localhost", mainForm().txt_talrevo_server.Text)
+                    Assert.False(mainForm().DataTab.TabPages.Contains(mainForm().tabAdvanced))
+                End Sub)
+
+        Dim ini = settingsFile(gui)
+        For Each section In {"[PROXY]", "[VERSION]", "[MYOB]", "[LOGIN]", "[LINK]", "[NUD]", "[DEBUG]"}
+            Assert.Contains(section, ini)
+        Next
+        Assert.Contains("RUNONCE = false", ini)
+        Assert.Matches("\[HOSTS\]\s+0 = localhost", ini)
+        Assert.Matches("\[USERNAMES\]\s+0 = apiuser", ini)
+        Assert.Contains("MYOB_UN = Administrator", ini)
+        Assert.Equal("secret", Crypto.Decrypt(Text.RegularExpressions.Regex.Match(ini, "\[PASSWORDS\]\s+0 = (\S+)").Groups(1).Value, Key))
+        Assert.True(passwordMasked)
+    End Sub
+
+    <Fact>
+    Public Sub SecondStartReadsTheSavedHostAndSettingsBack()
+        Dim gui As New Gui()
+        Directory.CreateDirectory(gui.SettingsFolder)
+        File.WriteAllText(Path.Combine(gui.SettingsFolder, "myobSettings.ini"),
+            "[VERSION]" & vbLf & "RUNONCE = false" & vbLf & "TYPE = 0" & vbLf &
+            "[LOGIN]" & vbLf & "HOSTID = 0" & vbLf &
+            "[HOSTS]" & vbLf & "0 = localhost" & vbLf &
+            "[USERNAMES]" & vbLf & "0 = apiuser" & vbLf &
+            "[PASSWORDS]" & vbLf & "0 = " & Crypto.Encrypt("secret", Key) & vbLf &
+            "[MYOB]" & vbLf & "MYOB_UN = Administrator" & vbLf & "MYOB_PASS = " & Crypto.Encrypt("myobpass", Key) & vbLf &
+            "[LINK]" & vbLf & "cb_jobs = True" & vbLf & "tb_taxInc = GST" & vbLf)
+        gui.Run(Sub()
+                    mainForm().Show()
+                    Assert.Equal("localhost", mainForm().txt_talrevo_server.Text)
+                    Assert.Equal("apiuser", mainForm().txt_talrevo_username.Text)
+                    Assert.Equal("secret", mainForm().txt_talrevo_password.Text)
+                    Assert.Equal("myobpass", mainForm().txt_myob_password.Text)
+                    Assert.True(mainForm().cb_jobs.Checked)
+                    Assert.Equal("GST", mainForm().tb_taxInc.Text)
+                End Sub)
+        Assert.DoesNotContain(gui.Seen, Function(title) title.StartsWith("Select talreVo Edition"))
+    End Sub
+
+    <Fact>
+    Public Sub LegacySettingsFileIsMigrated()
+        Dim gui As New Gui()
+        Dim legacy = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "burgercranker.ini")
+        File.WriteAllLines(legacy, {"talreVo_Version=Enterprise", "UserId=legacyuser", "Password=legacypass", "Host=localhost", "myob_username=LegacyAdmin", "Clients=on", "Inventory=yes"})
+        gui.Run(Sub() mainForm().Show())
+
+        Dim ini = settingsFile(gui)
+        Assert.Matches("\[USERNAMES\]\s+0 = legacyuser", ini)
+        Assert.Contains("MYOB_UN = LegacyAdmin", ini)
+        Assert.False(File.Exists(legacy))
+        Assert.True(File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "burgercranker.old")))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowSavesTheSettings()
+        Dim gui As New Gui()
+        gui.Run(Sub()
+                    mainForm().Show()
+                    mainForm().txt_myob_username.Text = "ChangedAdmin"
+                    mainForm().Close()
+                End Sub)
+        Assert.Contains("MYOB_UN = ChangedAdmin", settingsFile(gui))
+    End Sub
+
+End Class
