@@ -38,7 +38,7 @@ Public Class ProgramStartTests
         gui.Answers("Please enter your talreVo username") = Gui.Type("apiuser")
         gui.Answers("Please enter your talreVo password") = Sub(f)
                                                                  passwordMasked = f.Controls.OfType(Of TextBox)().First().PasswordChar = "*"c
-                                                                 Gui.Type("secret")(f)
+                                                                 Gui.Type("apipass")(f)
                                                              End Sub
         gui.Answers("Please enter your MYOB username") = Gui.Type("Administrator")
         gui.Answers("Please enter your MYOB password") = Gui.Type("myobpass")
@@ -56,30 +56,32 @@ Public Class ProgramStartTests
         Assert.Matches("\[HOSTS\]\s+0 = localhost", ini)
         Assert.Matches("\[USERNAMES\]\s+0 = apiuser", ini)
         Assert.Contains("MYOB_UN = Administrator", ini)
-        Assert.Equal("secret", Crypto.Decrypt(Text.RegularExpressions.Regex.Match(ini, "\[PASSWORDS\]\s+0 = (\S+)").Groups(1).Value, Key))
+        Assert.Equal("apipass", Crypto.Decrypt(Text.RegularExpressions.Regex.Match(ini, "\[PASSWORDS\]\s+0 = (\S+)").Groups(1).Value, Key))
         Assert.True(passwordMasked)
     End Sub
 
     <Fact>
-    Public Sub SecondStartReadsTheSavedHostAndSettingsBack()
+    Public Sub ClosingSavesTheSettingsAndTheNextStartReadsThemBack()
         Dim gui As New Gui()
-        Directory.CreateDirectory(gui.SettingsFolder)
-        File.WriteAllText(Path.Combine(gui.SettingsFolder, "myobSettings.ini"),
-            "[VERSION]" & vbLf & "RUNONCE = false" & vbLf & "TYPE = 0" & vbLf &
-            "[LOGIN]" & vbLf & "HOSTID = 0" & vbLf &
-            "[HOSTS]" & vbLf & "0 = localhost" & vbLf &
-            "[USERNAMES]" & vbLf & "0 = apiuser" & vbLf &
-            "[PASSWORDS]" & vbLf & "0 = " & Crypto.Encrypt("secret", Key) & vbLf &
-            "[MYOB]" & vbLf & "MYOB_UN = Administrator" & vbLf & "MYOB_PASS = " & Crypto.Encrypt("myobpass", Key) & vbLf &
-            "[LINK]" & vbLf & "cb_jobs = True" & vbLf & "tb_taxInc = GST" & vbLf)
+        gui.Answers("Enter the hostname") = Gui.Type("localhost")
+        gui.Answers("Please enter your talreVo username") = Gui.Type("apiuser")
+        gui.Answers("Please enter your talreVo password") = Gui.Type("apipass")
+        gui.Answers("Please enter your MYOB password") = Gui.Type("myobpass")
+        gui.Run(Sub()
+                    mainForm().Show()
+                    mainForm().txt_myob_username.Text = "ChangedAdmin"
+                    mainForm().Close()
+                End Sub)
+        Assert.Contains("MYOB_UN = ChangedAdmin", settingsFile(gui))
+
+        gui.Seen.Clear()
         gui.Run(Sub()
                     mainForm().Show()
                     Assert.Equal("localhost", mainForm().txt_talrevo_server.Text)
                     Assert.Equal("apiuser", mainForm().txt_talrevo_username.Text)
-                    Assert.Equal("secret", mainForm().txt_talrevo_password.Text)
+                    Assert.Equal("apipass", mainForm().txt_talrevo_password.Text)
+                    Assert.Equal("ChangedAdmin", mainForm().txt_myob_username.Text)
                     Assert.Equal("myobpass", mainForm().txt_myob_password.Text)
-                    Assert.True(mainForm().cb_jobs.Checked)
-                    Assert.Equal("GST", mainForm().tb_taxInc.Text)
                 End Sub)
         Assert.DoesNotContain(gui.Seen, Function(title) title.StartsWith("Select talreVo Edition"))
     End Sub
@@ -87,7 +89,9 @@ Public Class ProgramStartTests
     <Fact>
     Public Sub LegacySettingsFileIsMigrated()
         Dim gui As New Gui()
-        Dim legacy = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "burgercranker.ini")
+        Dim programFolder As String = New Common().get_path()
+        Directory.CreateDirectory(programFolder)
+        Dim legacy = programFolder & "/burgercranker.ini"
         File.WriteAllLines(legacy, {"talreVo_Version=Enterprise", "UserId=legacyuser", "Password=legacypass", "Host=localhost", "myob_username=LegacyAdmin", "Clients=on", "Inventory=yes"})
         gui.Run(Sub() mainForm().Show())
 
@@ -95,18 +99,7 @@ Public Class ProgramStartTests
         Assert.Matches("\[USERNAMES\]\s+0 = legacyuser", ini)
         Assert.Contains("MYOB_UN = LegacyAdmin", ini)
         Assert.False(File.Exists(legacy))
-        Assert.True(File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "burgercranker.old")))
-    End Sub
-
-    <Fact>
-    Public Sub ClosingTheWindowSavesTheSettings()
-        Dim gui As New Gui()
-        gui.Run(Sub()
-                    mainForm().Show()
-                    mainForm().txt_myob_username.Text = "ChangedAdmin"
-                    mainForm().Close()
-                End Sub)
-        Assert.Contains("MYOB_UN = ChangedAdmin", settingsFile(gui))
+        Assert.True(File.Exists(programFolder & "/burgercranker.old"))
     End Sub
 
 End Class

@@ -573,6 +573,7 @@ Partial Public Class AccountingLinkMain
 
 
             responseXML = responseXMLreader.ReadToEnd()
+            responseFromServer.Close()
             If responseXML <> "" Then
                 Dim oJson As JObject = JObject.Parse(responseXML)
                 Dim output = oJson("result")

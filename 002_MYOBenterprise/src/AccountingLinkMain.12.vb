@@ -147,6 +147,7 @@ Partial Public Class AccountingLinkMain
             Dim myResp As WebResponse = myReq.GetResponse()
             Dim streamReader = New StreamReader(myResp.GetResponseStream(), Encoding.UTF8)
             response = streamReader.ReadToEnd()
+            myResp.Close()
             If response <> "" Then
                 Dim jsonObj As Linq.JObject = Linq.JObject.Parse(response)
                 Dim jsonToken As Linq.JToken = jsonObj.Item("result")
@@ -382,6 +383,7 @@ Partial Public Class AccountingLinkMain
             Dim myResp As WebResponse = myReq.GetResponse()
             Dim streamReader = New StreamReader(myResp.GetResponseStream(), Encoding.UTF8)
             response = streamReader.ReadToEnd()
+            myResp.Close()
             If response <> "" Then
                 Dim jsonObj As Linq.JObject = Linq.JObject.Parse(response)
                 Dim jsonToken As Linq.JToken = jsonObj.Item("result")

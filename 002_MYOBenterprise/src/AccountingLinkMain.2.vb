@@ -194,6 +194,7 @@ Partial Public Class AccountingLinkMain
     ''' </summary>
     Private Sub AccountingLinkMain_Load(sender As Object, e As EventArgs) Handles Me.Load
         AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf common.UnhandledExceptionEventRaised
+        Application.AddMessageFilter(New PasswordPromptFilter())
         path = common.get_path()
         CheckBox2_CheckedChanged_2(cb_roaming, e)
         Log_file_Dir = settingsPath & "\Logs\"
@@ -236,7 +237,10 @@ Partial Public Class AccountingLinkMain
         If Not common.checkRunOnce() Then run_setup_wizard()
 
         If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\talreVo_MYOB_AL") IsNot Nothing Then loadRegistrySettings()
-        If IO.File.Exists(path & "\burgercranker.ini") Then process_ini_file()
+        If IO.File.Exists(path & "\burgercranker.ini") Then
+            process_ini_file()
+            save_talrevoMYOBsettings(True)
+        End If
         clean_program_files()
         clean_old_files()
         check_exe_name()

@@ -281,6 +281,7 @@ Partial Public Class AccountingLinkMain
             Dim httpResponseStream As New StreamReader(httpResponse.GetResponseStream(), Encoding.ASCII)
 
             Dim tbResponse As String = httpResponseStream.ReadToEnd()
+            httpResponse.Close()
             tbResponse = tbResponse.Substring(tbResponse.IndexOf("<"))
 
             If InStr(tbResponse, "<Status>Ok") Then

@@ -74,6 +74,7 @@ Partial Public Class AccountingLinkMain
             Dim responseStream As StreamReader = New StreamReader((response.GetResponseStream), System.Text.Encoding.ASCII)
 
             Dim response_string As String = responseStream.ReadToEnd()
+            response.Close()
             response_string = response_string.Substring(response_string.IndexOf("<"))
 
             ' Interpret the returned XML data from the Web server

@@ -392,6 +392,7 @@ Partial Public Class Common
                 Dim reader As New StreamReader(httpResponse.GetResponseStream, System.Text.Encoding.UTF8)
 
                 Dim output As String = reader.ReadToEnd()
+                httpResponse.Close()
                 Return output
 
             Else
@@ -399,6 +400,7 @@ Partial Public Class Common
                 Dim reader As New StreamReader(httpResponse.GetResponseStream, System.Text.Encoding.ASCII)
 
                 Dim output As String = reader.ReadToEnd()
+                httpResponse.Close()
                 output = remove_tags(output, True)
                 Return output
             End If

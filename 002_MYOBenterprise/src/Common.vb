@@ -434,6 +434,7 @@ Partial Public Class Common
             Dim reader As New StreamReader(response.GetResponseStream(), System.Text.Encoding.UTF8)
 
             ThisResult = reader.ReadToEnd()
+            response.Close()
 
 
         Catch ex As Exception

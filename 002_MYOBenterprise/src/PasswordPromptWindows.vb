@@ -38,4 +38,21 @@ Module PasswordPromptWindows
         Return 0
     End Function
 
+    ''' <summary>
+    ''' Under Mono a form's WndProc sees no message while an InputBox is open, so the masking that
+    ''' the WndProc overrides do runs from the application's message filter, which sees the prompt's
+    ''' own messages.
+    ''' </summary>
+    Class PasswordPromptFilter
+        Implements IMessageFilter
+
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            For Each title As String In {"Please enter your talreVo password", "Please enter your MYOB password", "Please enter your proxy password"}
+                Dim prompt As Integer = FindWindow(Nothing, title)
+                If prompt > 0 Then SendMessage(GetWindow(prompt, AccountingLinkMain.GW_CHILD), AccountingLinkMain.EM_SETPASSWORDCHAR, AscW("*"c), 0)
+            Next
+            Return False
+        End Function
+    End Class
+
 End Module
