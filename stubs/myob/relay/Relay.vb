@@ -25,8 +25,10 @@ Module Relay
             End Try
             client.NoDelay = True
             server.NoDelay = True
-            Dim up As New Thread(Sub() Pump(client, server, True))
-            Dim down As New Thread(Sub() Pump(server, client, False))
+            Dim fromClient As Stream = client.GetStream()
+            Dim fromServer As Stream = server.GetStream()
+            Dim up As New Thread(Sub() Pump(fromClient, fromServer, True))
+            Dim down As New Thread(Sub() Pump(fromServer, fromClient, False))
             up.IsBackground = True
             down.IsBackground = True
             up.Start()
@@ -36,10 +38,8 @@ Module Relay
 
     ' Copies one direction of a connection. From the client, each packet (3-byte length, sequence number,
     ' payload) is read whole; a command packet (sequence 0) that is COM_QUERY (3) or COM_STMT_PREPARE (22)
-    ' has its statement rewritten and its length set anew.
-    Sub Pump(source As TcpClient, target As TcpClient, fromClient As Boolean)
-        Dim input As Stream = source.GetStream()
-        Dim output As Stream = target.GetStream()
+    ' has its statement rewritten and its length set anew. The end of either side closes both.
+    Sub Pump(input As Stream, output As Stream, fromClient As Boolean)
         Try
             If Not fromClient Then
                 Dim buffer(65535) As Byte
@@ -69,11 +69,10 @@ Module Relay
                     output.Write(payload, 0, length)
                 End While
             End If
-        Catch ex As IOException
-        Catch ex As ObjectDisposedException
+        Catch ex As Exception     ' the other side closed the connection
         End Try
-        source.Close()
-        target.Close()
+        input.Close()
+        output.Close()
     End Sub
 
     Function ReadAll(input As Stream, buffer As Byte(), count As Integer) As Boolean
