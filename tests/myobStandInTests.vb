@@ -4,9 +4,16 @@
 ' refused row in MYOB's error form.
 Public Class myobStandInTests
 
-    ' What 002's myobCS builds for the default driver (MYOAU1001, found by its registry scan), matchID ""
-    ' and an empty password, with the settings user "Administrator" and data file "myob".
-    Private Const myobCS As String = "Driver={MYOAU1001}; TYPE=MYOB; UID=Administrator; DATABASE=myob; HOST_EXE_PATH=C:\Premier\MYOBP.exe; NETWORK_PROTOCOL=NONET; DRIVER_COMPLETION=DRIVER_NOPROMPT;ACCESS_TYPE=READ_WRITE;SUPPRESS_WARNINGS=TRUE; INSERT_TYPE= UPDATE_DUPLICATES; KEY=YOUR_ODBC_DEVELOPER_KEY_AU;IDENTIFY_BY=CARD_ID;"
+    ' The program's own connection string (myobCS, with the driver its registry scan picks) for the
+    ' settings user "Administrator", no password and the data file "myob".
+    Private Shared ReadOnly myobCS As String = programConnectionString()
+
+    Private Shared Function programConnectionString() As String
+        Dim form As New MYOBenterprise.AccountingLinkMain()
+        form.txt_myob_username.Text = "Administrator"
+        form.txt_location_of_data_file.Text = "myob"
+        Return form.myobCS("")
+    End Function
 
     Private Shared ReadOnly rnd As New Random()
 
