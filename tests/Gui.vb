@@ -28,6 +28,16 @@ Public Class Gui
 
     Public Shared ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
 
+    ''' <summary>Lets the UI thread work (background workers report back through it) until the condition holds.</summary>
+    Public Shared Sub WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 30, Optional shown As Func(Of String) = Nothing)
+        Dim until = DateTime.Now.AddSeconds(seconds)
+        While Not condition() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+        Assert.True(condition(), "The condition did not come true in time. " & If(shown Is Nothing, "", shown()))
+    End Sub
+
     Public Sub Run(body As Action)
         Dim failure As Exception = Nothing
         Dim ui As New Thread(Sub()
