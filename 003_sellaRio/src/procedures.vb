@@ -54,7 +54,7 @@ Public Class procedures
         v10XMLTOObjectTransation.Add("Client", "AccRecResult")
         v10XMLTOObjectTransation.Add("Supplier", "AccPayResult")
         v10XMLTOObjectTransation.Add("Contractor", "AccPayResult")
-        v10XMLTOObjectTransation.Add("Employee", "Employee")
+        v10XMLTOObjectTransation.Add("Employee", "EmployeeResult")
         v10XMLTOObjectTransation.Add("Invoice", "InvoiceResult")
         v10XMLTOObjectTransation.Add("Payment", "PaymentResult")
         v10XMLTOObjectTransation.Add("Supplier Invoice", "SupplierInvoiceResult")
@@ -216,7 +216,7 @@ Public Class procedures
 
     ''' <summary>
     ''' Returns a two-item list: the typed rows, and at matching indexes the text of each row. The
-    ''' process functions pair the two by position. Returns Nothing when no row comes back. An
+    ''' process functions pair the two by position. Both lists are empty when no row comes back. An
     ''' unknown type throws KeyNotFoundException from the lookups below before any request is sent.
     ''' </summary>
     Public Function getTransactions(Of T)(ByVal type As String, Optional v11Function As String = "Search", Optional ByVal extraLists As IList(Of ExtraList) = Nothing) As Object
@@ -306,12 +306,9 @@ Public Class procedures
 
 
             End If
-            If returnedResults.Count > 0 Then
-                results.Add(returnedResults)
-                results.Add(jsonResults)
-                Return results
-            End If
-            Return Nothing
+            results.Add(returnedResults)
+            results.Add(jsonResults)
+            Return results
 
 
         Catch ex As Exception
@@ -612,7 +609,7 @@ Public Class procedures
             Dim rowCount As Integer = 0
             For Each thisInvoice As SupplierInvoiceResult In OriginalInvoices
                 thisInvoice.json = returnedResult(rowCount)
-                thisInvoice.Departments = Me.addDepartmentsToSupplierInvoice(thisInvoice)
+                If (talrevoConnection.v11 = False) Then thisInvoice.Departments = Me.addDepartmentsToSupplierInvoice(thisInvoice)
                 Dim thisInvoiceIsCredit As Boolean = False
                 Dim tempTotalAmountex As Double = 0
                 Dim tempTotalAmountInc As Double = 0
