@@ -347,6 +347,9 @@ Public Class connection
                 ' below logs the failure.
                 ResponseString = ResponseString.Substring(ResponseString.IndexOf("<"))
             End If
+            ' Frees the connection: Mono keeps it taken until the response is closed, so with two
+            ' responses left open the next post to the same host waits until it times out.
+            TheResponse.Close()
             ' The match is checked on the response text of either version. It turns a
             ' normal-looking reply into an InternalException instead of returning it.
             If ResponseString.Contains("The section you are trying to access does not exist") Then
