@@ -82,9 +82,11 @@ Module Server
         Loop
     End Sub
 
-    ' Dates stay text, as the clients send and read them.
+    ' Dates stay text, as the clients send and read them; leading comments (the seed files' headers) are skipped.
     Private Function ParseJson(text As String) As JToken
         Using rd As New JsonTextReader(New StringReader(text)) With {.DateParseHandling = DateParseHandling.None}
+            Do While rd.Read() AndAlso rd.TokenType = JsonToken.Comment
+            Loop
             Return JToken.ReadFrom(rd)
         End Using
     End Function
