@@ -2,6 +2,7 @@
 ' string and SQL: the company test, a card import read back by the card query, an inventory journal in
 ' MYOB's multi-row form, an invoice, payment and bill read back by the duplicate and verify checks, and a
 ' refused row in MYOB's error form.
+<Collection("gui")>
 Public Class myobStandInTests
 
     ' The program's own connection string (myobCS, with the driver its registry scan picks) for the
