@@ -248,6 +248,12 @@ Module Server
                 Case "EmployeeTotalCount" : result = New JObject(New JProperty("TotalCount", Rows("Employee", company).Count))
                 Case "CustomerInsert"
                     result = Insert("AccRecContact", company, p("CustomerDetails"), PersonName(p("CustomerDetails"), "CompanyName"), "")
+                Case "CustomerUpdate"
+                    Dim client As JObject = ById("AccRecContact", Rows("AccRecContact", company), {CStr(p("CustomerID"))}).FirstOrDefault()
+                    If client Is Nothing Then Throw New Fault(404, "Customer not found")
+                    client.Merge(p("CustomerDetails"))
+                    client("AccRecContactName") = PersonName(p("CustomerDetails"), "CompanyName")
+                    result = CInt(client("AccRecContactID"))
                 Case "SupplierInsert"
                     result = Insert("AccPayContact", company, p("SupplierDetails"), CStr(p("SupplierDetails")("SupplierName")), "Supplier")
                 Case "EmployeeInsert"
