@@ -992,10 +992,12 @@ Partial Public Class AccountingLinkMain
             ' Reporting on how long the script took to execute
             thisStopwatch.Stop()
             elapsedTime = thisStopwatch.Elapsed
+            ' Cards left for the manual import files lock the program until button7 confirms their import.
+            If write_errorfile Then LockMeDown(True)
 
         End If
         ' The three options are reset so the next run starts with all of them off.
-        panel_import.Visible = False
+        panel_import.Visible = lockdown
         MYOBConnectionUpdateIDs.Close()
         ' CancelAsync only asks the worker to stop. It does not wait for it.
         totalTimeUpdateBGWorker.CancelAsync()
