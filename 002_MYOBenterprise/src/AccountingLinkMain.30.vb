@@ -602,7 +602,7 @@ Partial Public Class AccountingLinkMain
 
     Private Sub Button4_Click_1(sender As System.Object, e As System.EventArgs) Handles Button4.Click
 
-        With OpenFileDialog3
+        With OpenFileDialog4
             .InitialDirectory = "C:\"
             .Title = "Please select your MYOB Export File"
             .Filter = "MYOB Export File (*.txt)|*.txt"
