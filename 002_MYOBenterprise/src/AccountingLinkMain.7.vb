@@ -493,6 +493,7 @@ Partial Public Class AccountingLinkMain
                 cb_testmode.Checked = True
                 Me.Text = "MYOB Accounting Link - Version " & LargeRevision & "." & SmallRevision & " - " & "TEST MODE"
                 btn_matchIDs_wizard.Visible = True
+                btn_compare_report.Visible = True
                 lbl_test_history.Visible = True
                 lbl_test_main.Visible = True
                 lbl_test_setup.Visible = True
@@ -521,6 +522,7 @@ Partial Public Class AccountingLinkMain
                 lbl_test_setup.Visible = False
                 lbl_test_viewdata.Visible = False
                 btn_matchIDs_wizard.Visible = False
+                btn_compare_report.Visible = False
                 tabMain.BackColor = System.Drawing.Color.White
                 tabHistory.BackColor = System.Drawing.Color.White
                 tabSetup.BackColor = System.Drawing.Color.White
