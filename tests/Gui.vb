@@ -41,6 +41,7 @@ Public Class Gui
     Public Sub Run(body As Action)
         Dim failure As Exception = Nothing
         Dim ui As New Thread(Sub()
+                                 SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
                                  Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
                                  AddHandler timer.Tick, Sub() answerOpenForms()
                                  timer.Start()
