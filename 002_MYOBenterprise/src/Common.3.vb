@@ -213,9 +213,9 @@ Partial Public Class Common
                 AccountingLinkMain.txt_filtered.Clear()
                 Dim logs() As String = AccountingLinkMain.holdLog.Split(Chr(10))
                 For Each line In logs
-                    Dim columns As String() = line.Split(" ")
-                    If columns.Length > 4 Then
-                        If txt_arr.Contains(columns(4)) Then
+                    Dim columns As String() = line.Split(New String() {" :: "}, StringSplitOptions.None)
+                    If columns.Length > 1 Then
+                        If txt_arr.Contains(columns(1).Trim()) Then
                             return_str &= line & vbCrLf
                         End If
                     End If
