@@ -437,7 +437,8 @@ Partial Public Class AccountingLinkMain
         If (e.KeyCode = Keys.F4 And e.Modifiers = Keys.Alt) Then 'ALT+F4 Close Application
             e.Handled = True
             doClose = True
-            btn_exit.PerformClick()
+            BurgerCranker_Close(sender, e)
+            Exit Sub
         End If
         If (e.KeyCode = Keys.F And e.Control And Me.DataTab.SelectedTab Is tabMain) Then 'CTRL+f Find users - MAIN TAB
             Search_Data_Click(sender, e)
