@@ -315,6 +315,12 @@ Partial Public Class AccountingLinkMain
         End Select
     End Sub
     ''' <summary>
+    ''' The Tick All / Un-Tick All button does what a left click on the Select column's header does.
+    ''' </summary>
+    Private Sub btn_toggle_select_Click(sender As Object, e As EventArgs) Handles btn_toggle_select.Click
+        dgv_view_data_CellMouseDown(sender, New DataGridViewCellMouseEventArgs(2, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+    End Sub
+    ''' <summary>
     ''' Clears the search radio buttons and re-ticks every row. Always returns True.
     ''' </summary>
     Function uncheckallsearch()

@@ -281,7 +281,7 @@ Partial Public Class AccountingLinkMain
         Call hide_loading_panel()
     End Sub
 
-    Private Sub ShowXMLFromTalreVoToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles ShowXMLFromTalreVoToolStripMenuItem1.Click
+    Private Sub ShowXMLFromTalreVoToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles ShowXMLFromTalreVoToolStripMenuItem1.Click, btn_show_xml_data.Click
         Dim rowIndex As Integer = dgv_view_data.CurrentCell.RowIndex
         Dim datagridcellTYPE As DataGridViewCell = dgv_view_data.Item(0, dgv_view_data.CurrentCell.RowIndex)
         Dim datagridcellVALUE As DataGridViewCell = dgv_view_data.Item(5, dgv_view_data.CurrentCell.RowIndex)

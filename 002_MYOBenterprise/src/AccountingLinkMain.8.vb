@@ -533,6 +533,7 @@ Partial Public Class AccountingLinkMain
         End If
         dgv_view_data.Update()
         dgv_view_data.Refresh()
+        count_datagrid(True)
     End Sub
 
     Private Sub BurgerCranker_Close(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_exit.Click

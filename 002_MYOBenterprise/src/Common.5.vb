@@ -690,7 +690,7 @@ Partial Public Class Common
                                 pageNumber = pageNumber + 0
                             End If
                         End If
-                    ElseIf type = "Supplier Invoices" Or type = "Contractor Invoices" Then
+                    ElseIf type = "Supplier Invoices" Or type = "Contractor Invoices" Or type = "Supplier Credits" Then
                         Dim results As IList(Of SupplierInvoiceResult)
                         results = New List(Of SupplierInvoiceResult)
 
@@ -761,7 +761,7 @@ Partial Public Class Common
                                     If AccountingLinkMain.debug = True Then
                                         write_debug("    Number of " & type & " downloaded from talreVo " & results.Count)
                                     End If
-                                    If type = "Supplier Invoices" Then
+                                    If type.StartsWith("Supplier") Then
                                         AccountingLinkMain.xml_supinv_count = results.Count
                                     Else
                                         AccountingLinkMain.xml_coninv_count = results.Count
@@ -777,7 +777,7 @@ Partial Public Class Common
                                 Else
                                     AccountingLinkMain.txttoadd = "No New " & type & " found."
                                 End If
-                                If type = "Supplier Invoices" Then
+                                If type.StartsWith("Supplier") Then
                                     AccountingLinkMain.xml_supinv = ""
                                     AccountingLinkMain.xml_supinv_count = 0
                                 Else

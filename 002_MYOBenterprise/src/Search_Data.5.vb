@@ -506,8 +506,8 @@ Partial Public Class Search_Data
                                     ' Each contact is fetched at most once per run. The ID is
                                     ' recorded before the request, so a failed fetch is not
                                     ' retried for later invoices of the same contact.
-                                    If Not AccountingLinkMain.clientIDs.Contains(invoice.AccRecContactID) Then
-                                        AccountingLinkMain.clientIDs.Add(invoice.AccRecContactID)
+                                    If Not AccountingLinkMain.clientIDs.Contains("CLI" & invoice.AccRecContactID) Then
+                                        AccountingLinkMain.clientIDs.Add("CLI" & invoice.AccRecContactID)
 
                                         Dim extras As IList(Of ExtraList) = New List(Of ExtraList)
                                         Dim extra = New ExtraList

@@ -167,6 +167,9 @@ Partial Public Class Search_Data
 
         server_response = common.remove_tags(server_response, True)
         server_response = Replace(server_response, " & ", " &amp; ")
+        ' Contractor invoices come as ContractorInvoices//ContractorInvoice and keep their kind.
+        Dim kind As String = If(server_response.Contains("<ContractorInvoices>"), "Contractor", "Supplier")
+        server_response = server_response.Replace("ContractorInvoice", "SupplierInvoice")
 
         Try
             Dim thisInvoiceResult As New SupplierInvoiceResult
@@ -200,9 +203,9 @@ Partial Public Class Search_Data
                 ' empty one, becomes a credit. A missing InvoiceType throws here and the whole
                 ' batch is dropped.
                 If thisInvoiceResult.InvoiceType.Contains("Invoice") Then
-                    thisInvoiceResult.Type = "Supplier Invoice"
+                    thisInvoiceResult.Type = kind & " Invoice"
                 Else
-                    thisInvoiceResult.Type = "Supplier Credit"
+                    thisInvoiceResult.Type = kind & " Credit"
                 End If
 
                 invoices.Add(thisInvoiceResult)

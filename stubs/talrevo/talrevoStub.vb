@@ -159,7 +159,7 @@ Module Server
     End Function
 
     Private Function Digits(value As String) As String
-        Return Regex.Replace(If(value, ""), "\D", "")
+        Return Regex.Replace(If(value, ""), "\D", "").TrimStart("0"c)
     End Function
 
     Private Function ById(kind As String, rs As List(Of JObject), ids As IEnumerable(Of String)) As List(Of JObject)
@@ -347,7 +347,9 @@ Module Server
             Dim t As String() = v10Lists(stem)
             Dim rs As List(Of JObject) = Rows(t(0), company, t(1))
             Dim search As String = arg("Search")
-            rs = If(search = "export", Unexported(rs), ByName(t(0), rs, If(search, "")))
+            ' A v10 search by number (invoices, payments, jobs, journals, supplier invoices) gives the record's number.
+            Dim byNumber As List(Of JObject) = rs.Where(Function(r) (Digits(search) <> "" AndAlso Digits(CStr(r(kinds(t(0))(1)))) = Digits(search)) OrElse (search <> "" AndAlso CStr(r("AccPayInvoiceNo")) = search)).ToList()
+            rs = If(search = "export", Unexported(rs), ByName(t(0), rs, If(search, "")).Union(byNumber).ToList())
             rs = ByDate(t(0), rs, arg("StartDate"), arg("EndDate"))
             If rs.Count = 0 Then
                 Return Doc(If(stem = "Clients", {"<Clients></Clients>", "<Message>No clients found matching search criteria</Message>"}, {"<" & stem & "></" & stem & ">"}))
