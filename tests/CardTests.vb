@@ -16,7 +16,7 @@ Public Class CardTests
     Private Shared ReadOnly stubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "myob"))
 
     ''' <summary>Runs SQL as root on the MYOB stand-in's server (its socket, as stubs/myob/start) and returns the rows, tab-separated.</summary>
-    Private Shared Function sql(db As String, text As String) As String
+    Friend Shared Function sql(db As String, text As String) As String
         Dim socket = Path.Combine(If(Environment.GetEnvironmentVariable("MYOB_STANDIN_DIR"), "/var/lib/myob-standin"), "mysqld.sock")
         Dim p = Process.Start(New ProcessStartInfo("mariadb", "--no-defaults -N -u root --socket=" & socket & " " & db) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
         p.StandardInput.Write(text)
@@ -27,14 +27,14 @@ Public Class CardTests
     End Function
 
     ''' <summary>A new MYOB data file with the stand-in's schema and seed cards (2 active customers, suppliers and employees); dropped by the returned action.</summary>
-    Private Shared Function newDataFile() As String
+    Friend Shared Function newDataFile() As String
         Dim db = "cards_" & Guid.NewGuid().ToString("N").Substring(0, 12)
         sql("", "CREATE DATABASE " & db & "; GRANT ALL ON " & db & ".* TO 'Administrator'@'localhost'; GRANT ALL ON " & db & ".* TO 'Administrator'@'127.0.0.1';")
         sql(db, File.ReadAllText(Path.Combine(stubs, "schema.sql")) & vbLf & File.ReadAllText(Path.Combine(stubs, "seed.sql")))
         Return db
     End Function
 
-    Private Shared Sub dropDataFile(db As String)
+    Friend Shared Sub dropDataFile(db As String)
         sql("", "DROP DATABASE IF EXISTS " & db)
     End Sub
 

@@ -99,9 +99,9 @@ CREATE TABLE Import_General_Journals (JournalNumber TEXT, JournalDate TEXT, Memo
 DELIMITER //
 CREATE FUNCTION myob_inv(n TEXT) RETURNS VARCHAR(255) DETERMINISTIC      -- numeric invoice numbers padded to 8 digits
   RETURN IF(n REGEXP '^[0-9]+$' AND CHAR_LENGTH(n) < 8, LPAD(n, 8, '0'), n)//
-CREATE PROCEDURE myob_check_line(acct TEXT, tax TEXT)                    -- account and tax code of a transaction line
+CREATE PROCEDURE myob_check_line(acct TEXT, tax TEXT)                    -- account (with or without its separator) and tax code of a line
 BEGIN
-  IF COALESCE(acct,'') <> '' AND NOT EXISTS (SELECT 1 FROM Accounts WHERE AccountNumber = acct) THEN
+  IF COALESCE(acct,'') <> '' AND NOT EXISTS (SELECT 1 FROM Accounts WHERE REPLACE(AccountNumber,'-','') = REPLACE(acct,'-','')) THEN
     SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = '[ODBC] - Account number not found in list of postable accounts.';
   END IF;
   IF COALESCE(tax,'') <> '' AND NOT EXISTS (SELECT 1 FROM TaxCodes WHERE TaxCode = tax) THEN

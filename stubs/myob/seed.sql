@@ -38,7 +38,8 @@ INSERT INTO Jobs (JobNumber, JobName) VALUES ('100', 'Office fit-out'), ('200', 
 INSERT INTO Accounts (AccountNumber, AccountName) VALUES
   ('1-1000', 'Cheque Account'), ('1-1110', 'Undeposited Funds'), ('1-1200', 'Trade Debtors'), ('1-1300', 'Inventory'),
   ('2-1200', 'Trade Creditors'), ('2-1310', 'GST Collected'), ('2-1330', 'GST Paid'), ('4-1000', 'Sales'),
-  ('5-1000', 'Cost of Sales'), ('6-1000', 'Purchases'), ('6-2000', 'Subcontractors');
+  ('5-1000', 'Cost of Sales'), ('6-1000', 'Purchases'), ('6-2000', 'Subcontractors'),
+  ('4-2000', 'Sales - Materials'), ('5-1900', 'Stock Adjustments'), ('5-2000', 'Subcontract Costs'), ('6-1500', 'Merchant Fees');
 INSERT INTO TaxCodes (TaxCode, TaxCodeDescription) VALUES
   ('GST', 'Goods & Services Tax'), ('FRE', 'GST Free'), ('NCG', 'Non-Capital Acquisitions'),
   ('NCF', 'Non-Capital, GST Free'), ('N-T', 'Not Reportable'), ('CAP', 'Capital Acquisitions'), ('EXP', 'Export Sales');
