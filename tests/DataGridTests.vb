@@ -178,7 +178,7 @@ Public Class DataGridTests
                                         search(kind, "", New Date(2024, 3, 1), New Date(2024, 4, 5))
                                     Next
                                     Dim dependants = If(v10, "", "CLI101,")
-                                    Assert.Equal(If(v10, "101", "CLI101,CLI104"), found("Client by Name " & If(v10, "Bayside Cafe", "bay")))
+                                    Assert.Equal(If(v10, "CLI101", "CLI101,CLI104"), found("Client by Name " & If(v10, "Bayside Cafe", "bay")))
                                     Assert.Equal("EMP401", found("Employee by Name Sam Carter"))
                                     Assert.Equal("SUP202", found("Supplier by Name Copper & Co"))
                                     Assert.Equal("CON302", found("Contractor by Name Tile Right"))
@@ -187,7 +187,7 @@ Public Class DataGridTests
                                     Assert.Equal("502", found("Job Number 502"))
                                     Assert.Equal(If(v10, "", "CON301,") & "DM-112", found("Contractor Invoice (Receipt) by Number DM-112"))
                                     Assert.Equal("IJ000043", found("Inventory Journal by Number IJ000043"))
-                                    Assert.Equal(If(v10, "101,102,103,104", "CLI101,CLI102,CLI103,CLI104"), found("Client by Name *"))
+                                    Assert.Equal("CLI101,CLI102,CLI103,CLI104", found("Client by Name *"))
                                     Assert.Equal("1001,1002" & If(v10, "", ",CLI101,CLI102"), found("Invoice by Date Range "))
                                     Assert.Equal(If(v10, "", "1001,") & "2001" & If(v10, "", ",CLI101"), found("Payment by Date Range "))
                                     Assert.Equal("PS-8841,PS-8850" & If(v10, "", ",SUP201"), found("Supplier Invoice by Date Range "))

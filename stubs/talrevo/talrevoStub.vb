@@ -414,7 +414,8 @@ Module Server
             Else
                 Dim tag As String = If(xmlNames.ContainsKey(n), xmlNames(n), n)
                 If kind = "AccPayInvoice" AndAlso n = "Type" Then tag = "InvoiceType"
-                l.Add(El(tag, prop.Value))
+                ' A v10 client's ID is its MYOB card ID, "CLI" and the number (as InsertCustomer replies).
+                l.Add(El(tag, If(kind = "AccRecContact" AndAlso n = "AccRecContactID", "CLI" & CStr(prop.Value), prop.Value)))
             End If
         Next
     End Sub
