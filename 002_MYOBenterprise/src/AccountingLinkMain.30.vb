@@ -20,6 +20,7 @@ Partial Public Class AccountingLinkMain
     Private Sub btn_load_data_Click(sender As System.Object, e As System.EventArgs) Handles btn_load_data.Click
         If debug = True Then common.write_debug("----------------------------") 'for debig
         If debug = True Then common.write_debug("Load Data Initiated")
+        stopme = False
         Call show_loading_panel()
 
         Call uncheckallsearch()
@@ -419,6 +420,8 @@ Partial Public Class AccountingLinkMain
 
 #Region "History Tab"
     Private Sub fix_inventory_Click(sender As System.Object, e As System.EventArgs) Handles fix_inventory.Click
+        panel_gjfix.Visible = True
+        fix_inventory_journals()
     End Sub
 
     Private Sub txt_history_TextChanged(sender As Object, e As System.EventArgs) Handles txt_history.TextChanged
