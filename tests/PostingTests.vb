@@ -34,6 +34,7 @@ Public Class PostingTests
     Private Class Posted
         Public Log As String
         Public Left As List(Of String)
+        Public Errors As String
         Public Gui As Gui
     End Class
 
@@ -51,6 +52,7 @@ Public Class PostingTests
                            If before IsNot Nothing Then before()
                            press(Keys.Control Or Keys.S)
                            result.Log = mainForm().txt_history.Text
+                           result.Errors = String.Join(" ", {mainForm().lbl_clients_error, mainForm().lbl_inv_error}.Select(Function(l) l.Text & If(l.BackColor = Drawing.Color.Red, " red", "")))
                            load(kinds)
                            result.Left = rows()
                        End Sub)
@@ -161,6 +163,96 @@ Public Class PostingTests
                          Assert.Contains("JOURNALS = IJ000042|IJ000043|", File.ReadAllText(Path.Combine(p.Gui.SettingsFolder, "myobSettings.ini")))
                          Assert.Empty(p.Left)
                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateInvoiceStaysUnflaggedAndASkippedOneIsFlaggedWithoutExport()
+        withDataFile(Sub(db, talreVo)
+                         ' Invoice 1001 is in MYOB already ("Flag on duplicate" is off); 1002 is marked Skip Export.
+                         CardTests.sql(db, "INSERT INTO Sales (InvoiceNumber) VALUES ('00001001')")
+                         Dim p = post(db, talreVo, "cb_invoices", Sub()
+                                                                      mainForm().cb_flagondup.Checked = False
+                                                                      mainForm().dgv_view_data.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(4).Value) = "1002").Cells(3).Value = True
+                                                                  End Sub)
+                         Assert.Contains(":: Invoice ::  (1001) :: [Duplicate Record found in MYOB]", p.Log)
+                         Assert.Contains(":: Invoice ::  (1002) :: Skipping", p.Log)
+                         Assert.Equal("0", sql(db, "select count(*) from Import_Service_Sales"))
+                         Assert.Equal({"Invoice 1001"}, p.Left)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RowsMyobRefusesRaiseTheErrorCounterAndStayUnflagged()
+        withDataFile(Sub(db, talreVo)
+                         ' The invoices' customers are not in the data file.
+                         Dim p = post(db, talreVo, "cb_invoices")
+                         Assert.Contains(":: Invoice ::  (1001) :: Error Posting: Customer not found. Sale invoice not imported.", p.Log)
+                         Assert.Equal("0 2 red", p.Errors)
+                         Assert.Equal("0", sql(db, "select count(*) from Sales"))
+                         Assert.Equal({"Invoice 1001", "Invoice 1002"}, p.Left.OrderBy(Function(r) r))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StopEndsThePostAfterTheCurrentRow()
+        withDataFile(Sub(db, talreVo)
+                         Dim p = post(db, talreVo, "cb_clients cb_invoices",
+                                      Sub() AddHandler mainForm().txt_history.TextChanged, Sub()
+                                                                                                If mainForm().btn_stop.Enabled AndAlso mainForm().txt_history.Text.Contains("Exported into MYOB") Then press(Keys.Control Or Keys.C)
+                                                                                            End Sub)
+                         Assert.Equal("1", sql(db, "select count(*) from Customers where CardRecordID > 100"))
+                         Assert.DoesNotContain("Finished sending Invoices", p.Log)
+                         Assert.Equal(4, p.Left.Count)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PostWithNoDataLoadedSaysSo()
+        Using talreVo As New TalrevoInstance()
+            Dim gui = SetupTests.startedGui(talreVo.Host)
+            gui.Run(Sub()
+                        mainForm().Show()
+                        mainForm().Data_Exists = "No"
+                        mainForm().DataTab.SelectedTab = mainForm().tabMain
+                        press(Keys.Control Or Keys.S)
+                    End Sub)
+            Assert.Contains(gui.Seen, Function(t) t.StartsWith("There is no Data to Post"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub V10PostFlagsThroughTheV10Requests()
+        withDataFile(Sub(db, talreVo)
+                         Dim p = post(db, talreVo, "cb_clients cb_invoices")
+                         Assert.Contains(":: Invoice ::  (1001) ::  [Verified OK]", p.Log)
+                         Assert.Equal("00001001 00001002", sql(db, "select group_concat(InvoiceNumber order by 1 separator ' ') from Sales"))
+                         Assert.Empty(p.Left)
+                     End Sub, v10:=True)
+    End Sub
+
+    <Fact>
+    Public Sub FixInventoryJournalsReversesAJournalPostedWithTheWrongSign()
+        ' Fixing (test mode) reads the journals of the date range from talreVo as v10 XML.
+        withDataFile(Sub(db, talreVo)
+                         ' IJ000042 went to MYOB with its inventory line at the talreVo amount.
+                         CardTests.sql(db, "INSERT INTO Import_General_Journals (JournalNumber, Memo, AccountNumber, DebitExTaxAmount, CreditExTaxAmount) VALUES ('IJ000042', 'Stock written off - damaged pipe', '11300', '', '85.50'), ('IJ000042', 'Stock written off - damaged pipe', '51900', '85.50', '')")
+                         Dim gui = SetupTests.startedGui(talreVo.Host)
+                         gui.Run(Sub()
+                                     mainForm().Show()
+                                     mainForm().cb_talrevo_company.SelectedIndex = 0
+                                     mainForm().txt_location_of_data_file.Text = db
+                                     mainForm().DataTab.SelectedTab = mainForm().tabMain
+                                     press(Keys.Control Or Keys.Alt Or Keys.T)
+                                     mainForm().fix_inventory_date.Value = New Date(2024, 3, 1)
+                                     mainForm().fix_inventory_date2.Value = New Date(2024, 3, 31)
+                                     mainForm().fix_inventory.PerformClick()
+                                     Assert.Contains(":: Inventory Journal ::  (IJ000042) :: Fixed", mainForm().txt_history.Text)
+                                     mainForm().fix_inventory.PerformClick()
+                                     Assert.Contains(":: Inventory Journal ::  (IJ000042) :: Already Fixed", mainForm().txt_history.Text)
+                                 End Sub)
+                         Assert.Equal("1 Stock written off - damaged pipe 11300 -85.5 / 1 Stock written off - damaged pipe 51900 85.5 / 2 Reversal for Journal IJ000042 11300 85.5 / 2 Reversal for Journal IJ000042 51900 -85.5 / 1 Stock written off - damaged pipe 11300 85.5 / 1 Stock written off - damaged pipe 51900 -85.5",
+                                      sql(db, "select group_concat(GeneralJournalID, ' ', Memo, ' ', AccountNumber, ' ', TaxExclusiveAmount order by GeneralJournalLineID separator ' / ') from GeneralJournals join GeneralJournalLines using (GeneralJournalID)"))
+                     End Sub, v10:=True)
     End Sub
 
 End Class
