@@ -235,8 +235,8 @@ Public Class CardTests
                           "Bayside Cafe" & vbTab & vbTab & "Record ID 1" & vbTab & "1",
                           "Nguyen" & vbTab & "Anna" & vbTab & "Record ID 2" & vbTab & "2",
                           "Nobody Here" & vbTab & vbTab & "Record ID 3" & vbTab & "3",
-                          "Bayside Cafe" & vbTab & vbTab & "101" & vbTab & "1",
-                          "Nguyen" & vbTab & "Anna" & vbTab & "102" & vbTab & "2",
+                          "Bayside Cafe" & vbTab & vbTab & "CLI101" & vbTab & "1",
+                          "Nguyen" & vbTab & "Anna" & vbTab & "CLI102" & vbTab & "2",
                           "Nobody Here" & vbTab & vbTab & vbTab & "3"}, File.ReadAllLines(Path.Combine(Path.GetDirectoryName(export), "myobExport.txt")))
         End Using
     End Sub
