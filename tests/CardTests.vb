@@ -199,8 +199,7 @@ Public Class CardTests
                             mainForm().cb_clients.Checked = True
                             mainForm().cb_suppliers.Checked = False
                             mainForm().cb_employees.Checked = False
-                            ' No control starts Button4_Click (none is meant for it in the forms); it is called as a button would.
-                            GetType(AccountingLinkMain).GetMethod("Button4_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mainForm(), {mainForm(), EventArgs.Empty})
+                            mainForm().btn_update_talrevo.PerformClick()
                             found = mainForm().common.get_xml_from_talreVo("Clients", "Bayside Cafe", True, False, "", "", False, True)
                         End Sub)
                 Assert.Contains(gui.Seen, Function(t) t.StartsWith("talreVo Update Warning: WARNING!!" & vbNewLine & "This will update all of the CLIENT information"))

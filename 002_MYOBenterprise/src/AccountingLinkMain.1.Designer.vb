@@ -720,9 +720,17 @@ Partial Class AccountingLinkMain
         Me.lbl_test_history.Size = New System.Drawing.Size(955, 81)
         Me.lbl_test_history.TabIndex = 15
         Me.lbl_test_history.Visible = False
+        'btn_update_talrevo
+        Me.btn_update_talrevo = New System.Windows.Forms.Button()
+        Me.btn_update_talrevo.Location = New System.Drawing.Point(210, 328)
+        Me.btn_update_talrevo.Name = "btn_update_talrevo"
+        Me.btn_update_talrevo.Size = New System.Drawing.Size(183, 23)
+        Me.btn_update_talrevo.Text = "Update talreVo Cards from MYOB"
+        Me.btn_update_talrevo.UseVisualStyleBackColor = True
         'tabSetup
         Me.tabSetup.BackColor = System.Drawing.Color.White
         Me.tabSetup.Controls.Add(Me.panel_import)
+        Me.tabSetup.Controls.Add(Me.btn_update_talrevo)
         Me.tabSetup.Controls.Add(Me.tb_taxFree)
         Me.tabSetup.Controls.Add(Me.Label10)
         Me.tabSetup.Controls.Add(Me.lbl_selectedCompany)
@@ -758,4 +766,5 @@ Partial Class AccountingLinkMain
         Me.tabSetup.Controls.Add(Me.txt_location_of_data_file)
     End Sub
 
+    Friend WithEvents btn_update_talrevo As System.Windows.Forms.Button
 End Class

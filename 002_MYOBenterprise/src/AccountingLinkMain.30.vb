@@ -501,7 +501,7 @@ Partial Public Class AccountingLinkMain
 
 #End Region
 
-    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles btn_update_talrevo.Click
         If cb_talrevo_company.Enabled AndAlso cb_talrevo_company.Text = "" Then
             MsgBox("Please select a talreVo company from the Main tab before doing a talreVo update")
             Exit Sub
