@@ -60,6 +60,11 @@ Public Class DataGridTests
         GetType(DataGridView).GetMethod(eventMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mainForm().dgv_view_data, {args})
     End Sub
 
+    ''' <summary>The grid's CellMouseDown handler (Mono's grid raises none for a header cell).</summary>
+    Private Shared Sub mouseDown(args As DataGridViewCellMouseEventArgs)
+        GetType(AccountingLinkMain).GetMethod("dgv_view_data_CellMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mainForm(), {mainForm().dgv_view_data, args})
+    End Sub
+
     Private Shared Function log() As String
         Return mainForm().txt_history.Text
     End Function
@@ -215,6 +220,78 @@ Public Class DataGridTests
                                     searchForm().Button19.PerformClick()
                                     Assert.Equal("0", mainForm().lbl_job_loaded.Text)
                                     Assert.Equal("No", mainForm().Data_Exists)
+                                End Sub)
+        End Using
+    End Sub
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub GridRowsAreFilteredTickedSkippedChosenAndShown(v10 As Boolean)
+        Using talreVo As New TalrevoInstance(v10)
+            runProgram(talreVo, Sub()
+                                    Dim f = mainForm()
+                                    loadAll()
+                                    f.DataTab.SelectedTab = f.tabViewData
+                                    ' J28 filter by type: Supplier shows suppliers and contractors.
+                                    f.rb_vd_suppliers.Checked = True
+                                    Assert.Equal({"Contractor CON301", "Contractor CON302", "Supplier SUP201", "Supplier SUP202"}, rows(True).OrderBy(Function(r) r))
+                                    Assert.Equal("4 of 4", f.lbl_selected_sup.Text)
+                                    Assert.Equal(4, ticked(2).Count)
+                                    ' J29 untick all (CheckBox11) unticks only the filtered types; the header click and Tick All tick them again.
+                                    f.CheckBox11.Checked = False
+                                    Assert.Equal("0 of 4", f.lbl_selected_sup.Text)
+                                    mouseDown(New DataGridViewCellMouseEventArgs(2, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                                    Assert.Equal("4 of 4", f.lbl_selected_sup.Text)
+                                    Assert.Equal(4, ticked(2).Count)
+                                    f.btn_toggle_select.PerformClick()
+                                    Assert.Equal("0 of 4", f.lbl_selected_sup.Text)
+                                    Assert.Equal("Tick All", f.btn_toggle_select.Text)
+                                    f.btn_toggle_select.PerformClick()
+                                    Assert.Equal("4 of 4", f.lbl_selected_sup.Text)
+                                    ' All rows: every row shown and ticked; unticking skips read-only cells; Ctrl+A re-applies the tick state.
+                                    f.rb_vd_all.Checked = True
+                                    Assert.Equal(21, rows(True).Count)
+                                    f.CheckBox11.Checked = False
+                                    Assert.Equal({"Invalid Contractor Invoice TR-45", "Inventory IJ000042", "Inventory IJ000043"}, ticked(2))
+                                    f.CheckBox11.Checked = True
+                                    press(Keys.Control Or Keys.A)
+                                    Assert.Equal(21, ticked(2).Count)
+                                    ' J31 a click on one row's Select cell flips it and recounts.
+                                    Dim clientRow = f.dgv_view_data.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "Client").Index
+                                    raise("OnCellClick", New DataGridViewCellEventArgs(2, clientRow))
+                                    Assert.False(CBool(f.dgv_view_data.Rows(clientRow).Cells(2).Value))
+                                    Assert.Equal("2 of 3", f.lbl_selected_clients.Text)
+                                    ' J30 Skip Export for all: CheckBox1, the header of column 3 and Ctrl+S.
+                                    f.CheckBox1.Checked = True
+                                    Assert.Equal(19, ticked(3).Count)
+                                    Assert.DoesNotContain(ticked(3), Function(r) r.StartsWith("Inventory"))
+                                    mouseDown(New DataGridViewCellMouseEventArgs(3, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                                    Assert.Empty(ticked(3))
+                                    f.rb_vd_invoices.Checked = True
+                                    f.CheckBox1.Checked = True
+                                    Assert.Equal({"Invoice 1001", "Invoice 1002"}, ticked(3).OrderBy(Function(r) r))
+                                    ' J32 choose the selected lines: Skip-marked rows become selected, the Main labels show the counts.
+                                    f.rb_vd_all.Checked = True
+                                    f.CheckBox11.Checked = False
+                                    f.Button15.PerformClick()
+                                    Assert.Equal({"Invalid Contractor Invoice TR-45", "Inventory IJ000042", "Inventory IJ000043", "Invoice 1001", "Invoice 1002"}, ticked(2).OrderBy(Function(r) r))
+                                    Assert.Equal("2 of 2", f.lbl_inv_loaded.Text)
+                                    Assert.Equal("0 of 3", f.lbl_clients_loaded.Text)
+                                    Assert.Same(f.tabMain, f.DataTab.SelectedTab)
+                                    ' J33 the row's talreVo data: right-click menu and (in test mode) the Show XML button.
+                                    f.DataTab.SelectedTab = f.tabViewData
+                                    Dim jobRow = f.dgv_view_data.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(4).Value) = "502").Index
+                                    mouseDown(New DataGridViewCellMouseEventArgs(0, jobRow, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+                                    f.ShowXMLFromTalreVoToolStripMenuItem1.PerformClick()
+                                    Dim view = MYOBenterprise.My.MyProject.Forms.ViewData
+                                    Assert.True(view.Visible)
+                                    Assert.Equal("Data Imported From talreVo", view.Label1.Text)
+                                    Assert.Contains("Bathroom drain", view.TextBox1.Text)
+                                    press(Keys.Control Or Keys.Alt Or Keys.T)
+                                    Dim journalRow = f.dgv_view_data.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(4).Value) = "IJ000042").Index
+                                    f.dgv_view_data.CurrentCell = f.dgv_view_data.Rows(journalRow).Cells(1)
+                                    f.btn_show_xml_data.PerformClick()
+                                    Assert.Contains("Stock written off", view.TextBox1.Text)
                                 End Sub)
         End Using
     End Sub
