@@ -125,6 +125,26 @@ Public Class DataGridTests
     End Sub
 
     <Fact>
+    Public Sub LoadStopsAtABlankTaxCodeWithNoDefaultTaxCode()
+        Using talreVo As New TalrevoInstance()
+            Dim gui = runProgram(talreVo, Sub()
+                                              Dim f = mainForm()
+                                              For Each cb In {f.cb_clients, f.cb_suppliers, f.cb_contractors, f.cb_employees, f.cb_jobs, f.cb_payments, f.cb_sup_inv, f.cb_con_inv, f.cb_inventory, f.cb_load_dependents}
+                                                  cb.Checked = False
+                                              Next
+                                              f.cb_invoices.Checked = True
+                                              ' Invoice 1001's Materials line has no tax code and differing amounts.
+                                              f.tb_taxInc.Text = ""
+                                              f.DataTab.SelectedTab = f.tabMain
+                                              f.btn_load_data.PerformClick()
+                                              Assert.True(f.stopme)
+                                              Assert.DoesNotContain("Invoice 1001", rows())
+                                          End Sub)
+            Assert.Contains(gui.Seen, Function(t) t.StartsWith("Cannot Continue, No Default Sales Tax Code"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LoadSearchAndFilterAskForACompanyFirst()
         Using talreVo As New TalrevoInstance()
             Dim gui = runProgram(talreVo, Sub()
