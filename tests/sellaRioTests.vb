@@ -1,6 +1,6 @@
 ' 003 sellaRio against the talreVo stand-in started by stubs/start: https://localhost (v11 and v10)
-' and https://localhost:8443 (v10 only), seed data in stubs/talrevo/data. Company 1 is read only,
-' company 2 is the one whose clients get flagged, company 3 has no records.
+' and https://localhost:8443 (v10 only), seed data in stubs/talrevo/data; flagging runs on a private
+' instance. Company 3 has no records.
 Public Class sellaRioTests
     Private Const v10Host As String = "localhost:8443"
 
@@ -175,25 +175,26 @@ Public Class sellaRioTests
 
     <Fact>
     Public Sub FlaggingRemovesRecordsFromTheNextExport()
-        ' v11 FlagList on the https://localhost instance, v10 FlagClient on the v10-only one; each
-        ' flags one client of company 2 per run (restart the stand-in after five runs).
-        For Each host In {"localhost", v10Host}
-            Dim talreVo = connect(host, 2)
-            Dim control As New procedures(talreVo)
-            Dim before = control.getNewAccRecContacts().Select(Function(c) c.AccRecContactID).ToList()
-            Assert.True(before.Count > 1, "company 2 has no clients left to flag: run stubs/talrevo/start restart")
-            Dim flag As New List(Of ExtraList)
-            Dim reply As String
-            If talreVo.v11 Then
-                flag.Add(New ExtraList With {.key = "PIDs", .value = before(0), .type = "Array"})
-                reply = talreVo.doPost(extra.generateJson(talreVo, "AccRecContactFlagList", flag, "2"))
-                Assert.StartsWith("{""result"":true", reply)
-            Else
-                flag.Add(New ExtraList With {.key = "ID", .value = before(0)})
-                reply = talreVo.doPost(extra.generateXML(talreVo, "FlagClient", flag, "2"))
-                Assert.Contains("<Type>Flag Updated</Type>", reply)
-            End If
-            Assert.Equal(before.Skip(1), control.getNewAccRecContacts().Select(Function(c) c.AccRecContactID))
+        ' v11 FlagList and v10 FlagClient, each on a private stand-in with fresh seed data.
+        For Each v10Only In {False, True}
+            Using instance As New TalrevoInstance(v10Only)
+                Dim talreVo = connect(instance.Host, 2)
+                Dim control As New procedures(talreVo)
+                Dim before = control.getNewAccRecContacts().Select(Function(c) c.AccRecContactID).ToList()
+                Assert.True(before.Count > 1)
+                Dim flag As New List(Of ExtraList)
+                Dim reply As String
+                If talreVo.v11 Then
+                    flag.Add(New ExtraList With {.key = "PIDs", .value = before(0), .type = "Array"})
+                    reply = talreVo.doPost(extra.generateJson(talreVo, "AccRecContactFlagList", flag, "2"))
+                    Assert.StartsWith("{""result"":true", reply)
+                Else
+                    flag.Add(New ExtraList With {.key = "ID", .value = before(0)})
+                    reply = talreVo.doPost(extra.generateXML(talreVo, "FlagClient", flag, "2"))
+                    Assert.Contains("<Type>Flag Updated</Type>", reply)
+                End If
+                Assert.Equal(before.Skip(1), control.getNewAccRecContacts().Select(Function(c) c.AccRecContactID))
+            End Using
         Next
     End Sub
 End Class

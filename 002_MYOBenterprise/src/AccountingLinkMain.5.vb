@@ -108,6 +108,7 @@ Partial Public Class AccountingLinkMain
 
                 common.iniSave(Host + "_" + selectedCompany, "tb_taxIncPurchase", tb_taxIncPurchase.Text)
                 common.iniSave(Host + "_" + selectedCompany, "tb_taxFreePurchase", tb_taxFreePurchase.Text)
+                common.iniSave(Host + "_" + selectedCompany, "cb_invoice_salesperson", cb_invoice_salesperson.Checked)
             End If
 
 
