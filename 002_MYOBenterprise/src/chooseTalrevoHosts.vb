@@ -318,15 +318,16 @@ Public Class chooseTalrevoHosts
 
     ''' <summary>
     ''' Tests the host stored under hostID (HOSTS, USERNAMES, PASSWORDS, TYPES) with its own
-    ''' username and password: True when talreVo answers its version check.
+    ''' username and password: True when talreVo answers its version check without an error (a
+    ''' wrong login is answered with one). Type 0 is Enterprise; the others are Streamline.
     ''' </summary>
     Function testHost(ByVal hostID As String) As Boolean
         Dim host As String = common.iniLoad("HOSTS", hostID)
-        If common.iniLoad("TYPES", hostID) <> "E" Then host = AccountingLinkMain.simPROstreamline_webaddress
+        If common.iniLoad("TYPES", hostID) <> "0" Then host = AccountingLinkMain.simPROstreamline_webaddress
         Try
             Dim talreVo As New sellaRio.connection(common.iniLoad("USERNAMES", hostID), Crypto.Decrypt(common.iniLoad("PASSWORDS", hostID), "YOUR_ENCRYPTION_KEY"), host.Replace("https://", ""))
             talreVo.establishConnection()
-            Return True
+            Return talreVo.errors.Count = 0
         Catch ex As Exception
             common.writeLogToTalreVo("", "Error", "talreVo Host Test failed: " & ex.Message, 0, "")
             Return False
