@@ -17,6 +17,8 @@ Public Module Crypto
     End Function
 
     Public Function Decrypt(ByVal text As String, ByVal key As String) As String
+        ' An empty setting (a new settings file, a company section holding only the sync options) is no password.
+        If text = "" Then Return ""
         Dim cipher As Byte() = Convert.FromBase64String(text)
         Return System.Text.Encoding.UTF8.GetString(keyedAlgorithm(key).CreateDecryptor().TransformFinalBlock(cipher, 0, cipher.Length))
     End Function
