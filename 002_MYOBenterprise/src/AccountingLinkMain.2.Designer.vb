@@ -347,7 +347,6 @@ Partial Class AccountingLinkMain
         Me.Button20.TabIndex = 7
         Me.Button20.Text = "Show Company Linking"
         Me.Button20.UseVisualStyleBackColor = False
-        Me.Button20.Visible = False
         '
         'txt_talrevo_username
         '

@@ -32,7 +32,7 @@ Public Class Company_Linking
         Key_total = Me.DataGridView1.Rows.Count
         i = 0
 
-        regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\talreVo_MYOB_AL", True)
+        regKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\talreVo_MYOB_AL")
 
         While i < Key_total
 
