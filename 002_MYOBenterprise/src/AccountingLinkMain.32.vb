@@ -596,7 +596,7 @@ Partial Public Class AccountingLinkMain
     End Sub
 
     Private Sub CheckBox2_CheckedChanged_2(sender As Object, e As EventArgs) Handles cb_roaming.CheckedChanged
-        common.iniSave("VERSION", "UseRoamingSettings", sb_forceODBCVersion.SelectedItem)
+        common.iniSave("VERSION", "UseRoamingSettings", cb_roaming.Checked)
         If cb_roaming.Checked = True Then
             ' Roaming settings live under ApplicationData, which roams with the user profile.
             ' Otherwise LocalApplicationData is used. Only the roaming branch creates the folder.
