@@ -29,6 +29,12 @@ Partial Public Class AccountingLinkMain
         ' describes the string returned by the most recent call.
         newGenODBC = False
 
+        ' A driver forced on the Advanced tab replaces the detection, with its country.
+        If cb_forceODBCVersion.Checked And thisSupportedODBCDriverNameSaved <> "" Then
+            odbc_version = thisSupportedODBCDriverNameSaved
+            globalCountry = SupportedODBCDrivers(odbc_version)
+        End If
+
         ' Detection runs only while odbc_version is empty. odbc_version is not a local, so once a
         ' call sets it, later calls skip the registry and reuse the same driver and country.
         ' Clearing odbc_version forces a new scan.

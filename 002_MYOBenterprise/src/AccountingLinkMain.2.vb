@@ -250,6 +250,8 @@ Partial Public Class AccountingLinkMain
 
         parsedData = parser.LoadFile(settingsPath & "\" & settingsFileName)
         debug = common.iniLoad("DEBUG", "ON") = "1"
+        sb_forceODBCVersion.SelectedItem = common.iniLoad("VERSION", "ODBCForce")
+        cb_forceODBCVersion.Checked = common.iniLoad("VERSION", "UseODBCForce").ToString.ToLower = "true"
         If parsedData.Sections.ContainsSection("HOSTS") AndAlso parsedData("HOSTS").Count > 0 Then common.fillMultiHostDropdown()
         read_talrevo_MYOB_settings(True, False, True)
         If common.iniLoad("VERSION", "LOCKDOWN") = "true" Then LockMeDown(True)
