@@ -20,6 +20,7 @@ Partial Public Class AccountingLinkMain
     Private Sub btn_load_data_Click(sender As System.Object, e As System.EventArgs) Handles btn_load_data.Click
         If debug = True Then common.write_debug("----------------------------") 'for debig
         If debug = True Then common.write_debug("Load Data Initiated")
+        stopme = False
         Call show_loading_panel()
 
         Call uncheckallsearch()
@@ -281,7 +282,7 @@ Partial Public Class AccountingLinkMain
         Call hide_loading_panel()
     End Sub
 
-    Private Sub ShowXMLFromTalreVoToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles ShowXMLFromTalreVoToolStripMenuItem1.Click
+    Private Sub ShowXMLFromTalreVoToolStripMenuItem1_Click(sender As System.Object, e As System.EventArgs) Handles ShowXMLFromTalreVoToolStripMenuItem1.Click, btn_show_xml_data.Click
         Dim rowIndex As Integer = dgv_view_data.CurrentCell.RowIndex
         Dim datagridcellTYPE As DataGridViewCell = dgv_view_data.Item(0, dgv_view_data.CurrentCell.RowIndex)
         Dim datagridcellVALUE As DataGridViewCell = dgv_view_data.Item(5, dgv_view_data.CurrentCell.RowIndex)
@@ -419,6 +420,8 @@ Partial Public Class AccountingLinkMain
 
 #Region "History Tab"
     Private Sub fix_inventory_Click(sender As System.Object, e As System.EventArgs) Handles fix_inventory.Click
+        panel_gjfix.Visible = True
+        fix_inventory_journals()
     End Sub
 
     Private Sub txt_history_TextChanged(sender As Object, e As System.EventArgs) Handles txt_history.TextChanged
@@ -501,7 +504,7 @@ Partial Public Class AccountingLinkMain
 
 #End Region
 
-    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles btn_update_talrevo.Click
         If cb_talrevo_company.Enabled AndAlso cb_talrevo_company.Text = "" Then
             MsgBox("Please select a talreVo company from the Main tab before doing a talreVo update")
             Exit Sub
@@ -602,7 +605,7 @@ Partial Public Class AccountingLinkMain
 
     Private Sub Button4_Click_1(sender As System.Object, e As System.EventArgs) Handles Button4.Click
 
-        With OpenFileDialog3
+        With OpenFileDialog4
             .InitialDirectory = "C:\"
             .Title = "Please select your MYOB Export File"
             .Filter = "MYOB Export File (*.txt)|*.txt"

@@ -437,7 +437,8 @@ Partial Public Class AccountingLinkMain
         If (e.KeyCode = Keys.F4 And e.Modifiers = Keys.Alt) Then 'ALT+F4 Close Application
             e.Handled = True
             doClose = True
-            btn_exit.PerformClick()
+            BurgerCranker_Close(sender, e)
+            Exit Sub
         End If
         If (e.KeyCode = Keys.F And e.Control And Me.DataTab.SelectedTab Is tabMain) Then 'CTRL+f Find users - MAIN TAB
             Search_Data_Click(sender, e)
@@ -493,6 +494,7 @@ Partial Public Class AccountingLinkMain
                 cb_testmode.Checked = True
                 Me.Text = "MYOB Accounting Link - Version " & LargeRevision & "." & SmallRevision & " - " & "TEST MODE"
                 btn_matchIDs_wizard.Visible = True
+                btn_compare_report.Visible = True
                 lbl_test_history.Visible = True
                 lbl_test_main.Visible = True
                 lbl_test_setup.Visible = True
@@ -521,6 +523,7 @@ Partial Public Class AccountingLinkMain
                 lbl_test_setup.Visible = False
                 lbl_test_viewdata.Visible = False
                 btn_matchIDs_wizard.Visible = False
+                btn_compare_report.Visible = False
                 tabMain.BackColor = System.Drawing.Color.White
                 tabHistory.BackColor = System.Drawing.Color.White
                 tabSetup.BackColor = System.Drawing.Color.White
