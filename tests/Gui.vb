@@ -42,6 +42,11 @@ Public Class Gui
         Dim failure As Exception = Nothing
         Dim ui As New Thread(Sub()
                                  SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                 ' Mono posts to every such context (BackgroundWorker completions) through one control made on
+                                 ' the first UI thread, which is gone by the next run: each run's thread gets its own.
+                                 Dim poster As New Control()
+                                 poster.CreateControl()
+                                 GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, poster)
                                  Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
                                  AddHandler timer.Tick, Sub() answerOpenForms()
                                  timer.Start()
