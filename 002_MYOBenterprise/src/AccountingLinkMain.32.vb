@@ -110,6 +110,16 @@ Partial Public Class AccountingLinkMain
         Me.Close()
     End Sub
 
+    Private Sub Button20_Click(sender As Object, e As EventArgs) Handles Button20.Click
+        ' One row per talreVo company, added once: Save hides the form and keeps its rows.
+        If Company_Linking.DataGridView1.Rows.Count = 0 Then
+            For Each company As String In cb_talrevo_company.Items
+                Company_Linking.DataGridView1.Rows.Add(company, "")
+            Next
+        End If
+        Company_Linking.Show()
+    End Sub
+
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Process.Start(url_wiki_setup)
     End Sub
@@ -586,7 +596,7 @@ Partial Public Class AccountingLinkMain
     End Sub
 
     Private Sub CheckBox2_CheckedChanged_2(sender As Object, e As EventArgs) Handles cb_roaming.CheckedChanged
-        common.iniSave("VERSION", "UseRoamingSettings", sb_forceODBCVersion.SelectedItem)
+        common.iniSave("VERSION", "UseRoamingSettings", cb_roaming.Checked)
         If cb_roaming.Checked = True Then
             ' Roaming settings live under ApplicationData, which roams with the user profile.
             ' Otherwise LocalApplicationData is used. Only the roaming branch creates the folder.
