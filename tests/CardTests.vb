@@ -134,6 +134,9 @@ Public Class CardTests
 
                             ' Harbour Plumbing holds clients and suppliers already.
                             mainForm().cb_talrevo_company.SelectedIndex = 0
+                            ' A company's own settings section holds no MYOB settings yet, so they are entered again.
+                            mainForm().txt_myob_username.Text = "Administrator"
+                            mainForm().txt_location_of_data_file.Text = db
                             gui.Answers("Initial Import Warning") = Yes
                             mainForm().btn_initial_import.PerformClick()
                         End Sub)
