@@ -82,7 +82,7 @@ Public Class sellaRioTests
     <Fact>
     Public Sub GetNewRecordsOfEveryKindV10()
         Dim control As New procedures(connect(v10Host))
-        Assert.Equal("101,102,103", ids(control.getNewAccRecContacts(), Function(c) c.AccRecContactID))
+        Assert.Equal("CLI101,CLI102,CLI103", ids(control.getNewAccRecContacts(), Function(c) c.AccRecContactID))
         Assert.Equal("201:Supplier,202:Supplier,301:Contractor,302:Contractor", ids(control.getNewAccPayContacts(), Function(c) c.AccPayContactID & ":" & c.Type))
         Assert.Equal("401,402", ids(control.getNewEmployees(), Function(e) e.EmployeeID))
         Dim invoices = control.getNewClientInvoices()
