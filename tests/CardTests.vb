@@ -9,10 +9,6 @@ Imports MYOBenterprise
 <Collection("gui")>
 Public Class CardTests
 
-    Private Shared Function mainForm() As AccountingLinkMain
-        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
-    End Function
-
     Private Shared ReadOnly stubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "myob"))
 
     ''' <summary>Runs SQL as root on the MYOB stand-in's server (its socket, as stubs/myob/start) and returns the rows, tab-separated.</summary>
@@ -61,10 +57,6 @@ Public Class CardTests
                    f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                End Sub
     End Function
-
-    Private Shared Sub press(keys As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mainForm(), {New KeyEventArgs(keys)})
-    End Sub
 
     ''' <summary>A tab-separated card export of MYOB (header record first) in a folder of its own.</summary>
     Private Shared Function exportFile(ParamArray rows As String()) As String

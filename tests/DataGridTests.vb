@@ -6,10 +6,6 @@ Imports MYOBenterprise
 <Collection("gui")>
 Public Class DataGridTests
 
-    Private Shared Function mainForm() As AccountingLinkMain
-        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
-    End Function
-
     Private Shared Function searchForm() As Search_Data
         Return MYOBenterprise.My.MyProject.Forms.Search_Data
     End Function
@@ -50,10 +46,6 @@ Public Class DataGridTests
     Private Shared Function ticked(column As Integer) As List(Of String)
         Return mainForm().dgv_view_data.Rows.Cast(Of DataGridViewRow)().Where(Function(r) CStr(r.Cells(column).Value) = "True").Select(Function(r) CStr(r.Cells(0).Value) & " " & CStr(r.Cells(4).Value)).ToList()
     End Function
-
-    Private Shared Sub press(keys As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mainForm(), {New KeyEventArgs(keys)})
-    End Sub
 
     ''' <summary>Raises a grid event (OnCellClick, OnCellMouseDown) as the grid does on a click.</summary>
     Private Shared Sub raise(eventMethod As String, args As EventArgs)

@@ -82,3 +82,15 @@ End Class
 <CollectionDefinition("gui", DisableParallelization:=True)>
 Public Class GuiCollection
 End Class
+
+''' <summary>The program's main form on the current UI thread (its default instance, which Common reaches), and its keys.</summary>
+Public Module ProgramForms
+    Public Function mainForm() As MYOBenterprise.AccountingLinkMain
+        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
+    End Function
+
+    ''' <summary>Presses keys on the main form, as KeyDownIntercept receives them.</summary>
+    Public Sub press(keys As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mainForm(), {New KeyEventArgs(keys)})
+    End Sub
+End Module

@@ -5,15 +5,7 @@ Imports MYOBenterprise
 <Collection("gui")>
 Public Class HistoryTests
 
-    Private Shared Function mainForm() As AccountingLinkMain
-        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
-    End Function
-
     ''' <summary>A key press as the form receives it (KeyPreview sends every key to the form's KeyDown first).</summary>
-    Private Shared Sub press(keys As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mainForm(), {New KeyEventArgs(keys)})
-    End Sub
-
     Private Shared Function todaysLog(gui As Gui) As String
         Return Path.Combine(gui.SettingsFolder, "Logs", Now.ToString("yyyy-MM-dd") & ".log")
     End Function

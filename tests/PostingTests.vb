@@ -7,14 +7,6 @@ Imports MYOBenterprise
 <Collection("gui")>
 Public Class PostingTests
 
-    Private Shared Function mainForm() As AccountingLinkMain
-        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
-    End Function
-
-    Private Shared Sub press(keys As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(mainForm(), {New KeyEventArgs(keys)})
-    End Sub
-
     ''' <summary>"type record" of each grid row.</summary>
     Private Shared Function rows() As List(Of String)
         Return mainForm().dgv_view_data.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value) & " " & CStr(r.Cells(4).Value)).ToList()

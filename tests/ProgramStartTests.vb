@@ -6,10 +6,6 @@ Public Class ProgramStartTests
 
     Private Const Key As String = "YOUR_ENCRYPTION_KEY"
 
-    Private Shared Function mainForm() As AccountingLinkMain
-        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
-    End Function
-
     Private Shared Function settingsFile(gui As Gui) As String
         Return File.ReadAllText(Path.Combine(gui.SettingsFolder, "myobSettings.ini"))
     End Function

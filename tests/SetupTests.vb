@@ -6,10 +6,6 @@ Public Class SetupTests
 
     Private Const Key As String = "YOUR_ENCRYPTION_KEY"
 
-    Private Shared Function mainForm() As AccountingLinkMain
-        Return MYOBenterprise.My.MyProject.Forms.AccountingLinkMain
-    End Function
-
     Private Shared Function hostSetup() As chooseTalrevoHosts
         Return MYOBenterprise.My.MyProject.Forms.chooseTalrevoHosts
     End Function
