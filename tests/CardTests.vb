@@ -43,6 +43,7 @@ Public Class CardTests
         mainForm().Show()
         mainForm().cb_talrevo_company.SelectedIndex = company
         mainForm().DataTab.SelectedTab = mainForm().tabSetup
+        mainForm().txt_myob_username.Text = "Administrator"
         mainForm().txt_location_of_data_file.Text = dataFile
         mainForm().btn_initial_import.Enabled = True
     End Sub

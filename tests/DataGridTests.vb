@@ -21,6 +21,7 @@ Public Class DataGridTests
         gui.Run(Sub()
                     mainForm().Show()
                     If company >= 0 Then mainForm().cb_talrevo_company.SelectedIndex = company
+                    mainForm().txt_myob_username.Text = "Administrator"
                     mainForm().txt_location_of_data_file.Text = "myob"
                     body()
                 End Sub)

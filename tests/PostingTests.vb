@@ -39,6 +39,7 @@ Public Class PostingTests
         result.Gui.Run(Sub()
                            mainForm().Show()
                            mainForm().cb_talrevo_company.SelectedIndex = 0
+                           mainForm().txt_myob_username.Text = "Administrator"
                            mainForm().txt_location_of_data_file.Text = db
                            load(kinds)
                            If before IsNot Nothing Then before()
@@ -232,6 +233,7 @@ Public Class PostingTests
                          gui.Run(Sub()
                                      mainForm().Show()
                                      mainForm().cb_talrevo_company.SelectedIndex = 0
+                                     mainForm().txt_myob_username.Text = "Administrator"
                                      mainForm().txt_location_of_data_file.Text = db
                                      mainForm().DataTab.SelectedTab = mainForm().tabMain
                                      press(Keys.Control Or Keys.Alt Or Keys.T)

@@ -84,18 +84,45 @@ Public Class ProgramStartTests
 
     <Fact>
     Public Sub LegacySettingsFileIsMigrated()
-        Dim gui As New Gui()
+        Dim gui = SetupTests.startedGui()
+        gui.Run(Sub() mainForm().Show())
         Dim programFolder As String = New Common().get_path()
         Directory.CreateDirectory(programFolder)
         Dim legacy = programFolder & "/burgercranker.ini"
-        File.WriteAllLines(legacy, {"talreVo_Version=Enterprise", "UserId=legacyuser", "Password=legacypass", "Host=localhost", "myob_username=LegacyAdmin", "Clients=on", "Inventory=yes"})
-        gui.Run(Sub() mainForm().Show())
+        File.WriteAllLines(legacy, {"talreVo_Version=Enterprise", "UserId=legacyuser", "Password=legacypass", "Host=localhost", "myob_username=LegacyAdmin", "Clients=on", "Inventory=yes", "Jobs=on", "Contractors=on", "Invoices=off"})
+        gui.Run(Sub()
+                    mainForm().Show()
+                    Assert.Equal({True, True, False}, {mainForm().cb_jobs.Checked, mainForm().cb_contractors.Checked, mainForm().cb_invoices.Checked})
+                End Sub)
 
         Dim ini = settingsFile(gui)
         Assert.Matches("\[USERNAMES\]\s+0 = legacyuser", ini)
         Assert.Contains("MYOB_UN = LegacyAdmin", ini)
         Assert.False(File.Exists(legacy))
         Assert.True(File.Exists(programFolder & "/burgercranker.old"))
+    End Sub
+
+    <Fact>
+    Public Sub LegacyRegistrySettingsAreMigrated()
+        Dim gui = SetupTests.startedGui()
+        Using legacy = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\talreVo_MYOB_AL")
+            legacy.SetValue("talreVo_Version", "0")
+            legacy.SetValue("E_User_Id", "reguser")
+            legacy.SetValue("E_Pass", Crypto.Encrypt("regpass", Key))
+            legacy.SetValue("E_Host_IP", "localhost")
+            legacy.SetValue("cb_skipblanks", "off")
+            legacy.SetValue("cb_flagondup", "on")
+        End Using
+        Try
+            gui.Run(Sub()
+                        mainForm().Show()
+                        Assert.Equal({"reguser", "regpass"}, {mainForm().txt_talrevo_username.Text, mainForm().txt_talrevo_password.Text})
+                        Assert.Equal({False, True}, {mainForm().cb_skipblanks.Checked, mainForm().cb_flagondup.Checked})
+                    End Sub)
+            Assert.Null(Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\talreVo_MYOB_AL"))
+        Finally
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\talreVo_MYOB_AL", False)
+        End Try
     End Sub
 
 End Class

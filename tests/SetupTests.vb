@@ -108,6 +108,12 @@ Public Class SetupTests
                         Assert.Equal(v10.Host, mainForm().txt_talrevo_server.Text)
                         Assert.Equal({"Harbour Plumbing Pty Ltd", "Ridge Electrical", "Quiet Trading"}, mainForm().cb_talrevo_company.Items.Cast(Of String)())
                         Assert.True(mainForm().btn_load_data.Enabled)
+
+                        mainForm().DataTab.SelectedTab = mainForm().tabSetup
+                        mainForm().addBuilds.PerformClick()
+                        hostSetup().btn_cancel.PerformClick()
+                        Assert.Equal(1, mainForm().cb_hosts.SelectedIndex)
+                        Assert.Equal("1", setting(gui, "LOGIN", "HOSTID"))
                     End Sub)
         End Using
     End Sub
@@ -122,6 +128,7 @@ Public Class SetupTests
                         Assert.Equal("2", mainForm().company_ID)
                         Assert.Equal("2", setting(gui, talreVo.Host, "SELECTED_COMPANY"))
                         Assert.Equal("Settings for " & talreVo.Host & " Ridge Electrical", mainForm().lbl_selectedCompany.Text)
+                        Assert.DoesNotContain("Error reading saved settings", File.ReadAllText(Path.Combine(gui.SettingsFolder, "Logs", Now.ToString("yyyy-MM-dd") & ".log")))
 
                         mainForm().cb_talrevo_company.SelectedIndex = -1
                         Assert.Contains(gui.Seen, Function(title) title.EndsWith("You have to select a company."))
@@ -348,33 +355,16 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub CompanyLinkingSavesEachCompanysDataFileInTheRegistry()
-        Using talreVo As New TalrevoInstance()
-            Dim gui = startedGui(talreVo.Host)
-            Try
-                gui.Run(Sub()
-                            mainForm().Show()
-                            mainForm().DataTab.SelectedTab = mainForm().tabSetup
-                            mainForm().Button20.PerformClick()
-                            Dim linking = MYOBenterprise.My.MyProject.Forms.Company_Linking
-                            Assert.True(linking.Visible)
-                            Assert.Equal(3, linking.DataGridView1.Rows.Count)
-                            linking.DataGridView1.Rows(1).Cells(1).Value = "ridge.myo"
-                            linking.Button1.PerformClick()
-                            Assert.False(linking.Visible)
-                        End Sub)
-                Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\talreVo_MYOB_AL")
-                    Assert.Equal("ridge.myo", key.GetValue("MultiCompany_Ridge Electrical"))
-                    Assert.Null(key.GetValue("MultiCompany_Quiet Trading"))
-                End Using
-            Finally
-                Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\talreVo_MYOB_AL", False)
-            End Try
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ProxySettingsAreShownAndSaved()
+    Public Sub ProxySettingsAreShownSavedAndUsedAfterARestart()
+        Dim proxy As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        proxy.Start()
+        Dim port = CType(proxy.LocalEndpoint, Net.IPEndPoint).Port.ToString()
+        Dim firstRequestLine = Threading.Tasks.Task.Run(Function()
+                                                             Using client = proxy.AcceptTcpClient(), reader As New StreamReader(client.GetStream())
+                                                                 proxy.Stop()
+                                                                 Return reader.ReadLine()
+                                                             End Using
+                                                         End Function)
         Dim gui = startedGui()
         gui.Run(Sub()
                     mainForm().Show()
@@ -382,15 +372,24 @@ Public Class SetupTests
                     mainForm().DataTab.SelectedTab = mainForm().tabAdvanced
                     mainForm().cb_proxy.Checked = True
                     Assert.True(mainForm().txt_proxy.Visible)
-                    mainForm().txt_proxy.Text = "proxy.example"
-                    mainForm().txt_proxyport.Text = "3128"
+                    mainForm().txt_proxy.Text = "127.0.0.1"
+                    mainForm().txt_proxyport.Text = port
+                    mainForm().txt_proxyUN.Text = "proxyuser"
                     mainForm().txt_proxyPass.Text = "proxypass"
-                    Assert.Equal({"true", "proxy.example", "3128"}, {setting(gui, "PROXY", "ON"), setting(gui, "PROXY", "SERVER"), setting(gui, "PROXY", "PORT")})
+                    Assert.Equal({"true", "127.0.0.1", port}, {setting(gui, "PROXY", "ON"), setting(gui, "PROXY", "SERVER"), setting(gui, "PROXY", "PORT")})
                     Assert.Equal("proxypass", Crypto.Decrypt(setting(gui, "PROXY", "PASS"), Key))
+                    mainForm().Close()
+                End Sub)
+        gui.Run(Sub()
+                    mainForm().Show()
+                    Assert.True(mainForm().cb_proxy.Checked)
+                    Assert.Equal({"127.0.0.1", port, "proxyuser", "proxypass"}, {mainForm().txt_proxy.Text, mainForm().txt_proxyport.Text, mainForm().txt_proxyUN.Text, mainForm().txt_proxyPass.Text})
                     mainForm().cb_proxy.Checked = False
                     Assert.False(mainForm().txt_proxy.Visible)
                     Assert.Equal("false", setting(gui, "PROXY", "ON"))
                 End Sub)
+        Assert.True(firstRequestLine.Wait(TimeSpan.FromSeconds(10)))
+        Assert.StartsWith("CONNECT www.valvitra.com.au:443", firstRequestLine.Result)
     End Sub
 
     <Fact>

@@ -347,6 +347,7 @@ Partial Class AccountingLinkMain
         Me.Button20.TabIndex = 7
         Me.Button20.Text = "Show Company Linking"
         Me.Button20.UseVisualStyleBackColor = False
+        Me.Button20.Visible = False
         '
         'txt_talrevo_username
         '

@@ -189,7 +189,7 @@ Partial Public Class AccountingLinkMain
 
     ''' <summary>
     ''' Sets the paths and the request-name tables, creates or loads the INI settings, runs the
-    ''' first-run wizard and the migration of legacy settings, fills the host list and the saved
+    ''' first-run wizard and the migration of legacy settings, fills the proxy, the host list and the saved
     ''' settings, restores the lock-down, then checks for an update and the server's alert message.
     ''' </summary>
     Private Sub AccountingLinkMain_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -239,6 +239,7 @@ Partial Public Class AccountingLinkMain
         If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\talreVo_MYOB_AL") IsNot Nothing Then loadRegistrySettings()
         If IO.File.Exists(path & "\burgercranker.ini") Then
             process_ini_file()
+            selectedCompany = 0
             save_talrevoMYOBsettings(True)
         End If
         clean_program_files()
@@ -250,6 +251,11 @@ Partial Public Class AccountingLinkMain
 
         parsedData = parser.LoadFile(settingsPath & "\" & settingsFileName)
         debug = common.iniLoad("DEBUG", "ON") = "1"
+        txt_proxy.Text = common.iniLoad("PROXY", "SERVER")
+        txt_proxyport.Text = common.iniLoad("PROXY", "PORT")
+        txt_proxyUN.Text = common.iniLoad("PROXY", "UN")
+        txt_proxyPass.Text = Crypto.Decrypt(common.iniLoad("PROXY", "PASS"), "YOUR_ENCRYPTION_KEY")
+        cb_proxy.Checked = common.iniLoad("PROXY", "ON") = "true"
         sb_forceODBCVersion.SelectedItem = common.iniLoad("VERSION", "ODBCForce")
         cb_forceODBCVersion.Checked = common.iniLoad("VERSION", "UseODBCForce").ToString.ToLower = "true"
         If parsedData.Sections.ContainsSection("HOSTS") AndAlso parsedData("HOSTS").Count > 0 Then common.fillMultiHostDropdown()

@@ -110,16 +110,6 @@ Partial Public Class AccountingLinkMain
         Me.Close()
     End Sub
 
-    Private Sub Button20_Click(sender As Object, e As EventArgs) Handles Button20.Click
-        ' One row per talreVo company, added once: Save hides the form and keeps its rows.
-        If Company_Linking.DataGridView1.Rows.Count = 0 Then
-            For Each company As String In cb_talrevo_company.Items
-                Company_Linking.DataGridView1.Rows.Add(company, "")
-            Next
-        End If
-        Company_Linking.Show()
-    End Sub
-
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Process.Start(url_wiki_setup)
     End Sub

@@ -201,9 +201,9 @@ Partial Public Class AccountingLinkMain
 
             Dim flag As String = regKey.GetValue("cb_flagondup")
             If flag = "on" Then
-                cb_skipblanks.Checked = True
+                cb_flagondup.Checked = True
             Else
-                cb_skipblanks.Checked = False
+                cb_flagondup.Checked = False
             End If
 
             tempSelectedCompany = regKey.GetValue("Selected_Company")

@@ -154,6 +154,7 @@ Partial Public Class AccountingLinkMain
         parsedData("LINK").AddKey("cb_multiple_currencies", "false")
         parsedData("LINK").AddKey("cb_inventory", "false")
         parsedData("LINK").AddKey("cb_tracking", "false")
+        parsedData("LINK").AddKey("cb_cat_tracking", "false")
         parsedData("LINK").AddKey("cb_individual", "false")
         parsedData("LINK").AddKey("cb_flagondup", "false")
         parsedData("LINK").AddKey("cb_load_dependents", "false")

@@ -327,9 +327,10 @@ Partial Public Class Common
             Next
         End If
         AccountingLinkMain.isMultiHost = AccountingLinkMain.cb_hosts.Items.Count > 1
+        Dim savedHostID As String = AccountingLinkMain.parsedData.Item("LOGIN").Item("HOSTID")
         AccountingLinkMain.cb_hosts.SelectedIndex = 0
 
-        AccountingLinkMain.cb_hosts.SelectedIndex = AccountingLinkMain.hostKeys.IndexOf(AccountingLinkMain.parsedData.Item("LOGIN").Item("HOSTID"))
+        AccountingLinkMain.cb_hosts.SelectedIndex = AccountingLinkMain.hostKeys.IndexOf(savedHostID)
 
         If AccountingLinkMain.cb_hosts.Items.Count > 1 Then
             AccountingLinkMain.cb_hosts.Enabled = True

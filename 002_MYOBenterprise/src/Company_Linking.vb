@@ -32,7 +32,7 @@ Public Class Company_Linking
         Key_total = Me.DataGridView1.Rows.Count
         i = 0
 
-        regKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\talreVo_MYOB_AL")
+        regKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\talreVo_MYOB_AL", True)
 
         While i < Key_total
 
