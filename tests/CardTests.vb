@@ -64,7 +64,7 @@ Public Class CardTests
         Dim folder = Path.Combine(Path.GetTempPath(), "cards_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Dim name = Path.Combine(folder, "cards.txt")
-        File.WriteAllText(name, "Co./Last Name" & vbTab & "First Name" & vbTab & "Record ID" & vbTab & "Card ID" & vbCrLf & String.Join(vbCrLf, rows) & vbCrLf)
+        File.WriteAllText(name, "Co./Last Name" & vbTab & "First Name" & vbTab & "Card ID" & vbTab & "Record ID" & vbCrLf & String.Join(vbCrLf, rows) & vbCrLf)
         Return name
     End Function
 
@@ -79,6 +79,9 @@ Public Class CardTests
             Using talreVo As New TalrevoInstance()
                 Dim gui = SetupTests.startedGui(talreVo.Host)
                 gui.Answers("Initial Import Warning") = Yes
+                gui.Answers("Match ID Wizard") = Gui.Ok
+                gui.Answers("Please locate your MYOB Export File") = chooseFile(exportFile("Nobody Here" & vbTab & vbTab & "*None" & vbTab & "3"))
+                gui.Answers("Select talreVo product") = Sub(f) CType(f, matchIDWizard2).btn_ok.PerformClick()
                 gui.Run(Sub()
                             startProgram(db, 2)
                             mainForm().cb_clients.Checked = True
@@ -87,6 +90,10 @@ Public Class CardTests
                             mainForm().btn_initial_import.PerformClick()
                             Assert.False(mainForm().lockdown)
                             Assert.False(mainForm().panel_import.Visible)
+                            ' The match-ID wizard (test mode) runs after the import in the same session.
+                            press(Keys.Control Or Keys.Alt Or Keys.T)
+                            mainForm().btn_matchIDs_wizard.PerformClick()
+                            Assert.Contains("Nobody Here (MYOB Record ID: 3) not matched", mainForm().initial_import_progress.Text)
                         End Sub)
                 Assert.Contains(gui.Seen, Function(t) t.Contains("Initial import finished."))
                 ' New talreVo cards for the active cards (the seed's last client, supplier and employee are 116, 302
@@ -210,7 +217,7 @@ Public Class CardTests
 
     <Fact>
     Public Sub CreateWritesTheCardIDImportFileFromAnMyobExport()
-        Dim export = exportFile("Bayside Cafe" & vbTab & vbTab & "1" & vbTab & "*None", "Nguyen" & vbTab & "Anna" & vbTab & "2" & vbTab & "*None", "Nobody Here" & vbTab & vbTab & "3" & vbTab & "*None")
+        Dim export = exportFile("Bayside Cafe" & vbTab & vbTab & "*None" & vbTab & "1", "Nguyen" & vbTab & "Anna" & vbTab & "*None" & vbTab & "2", "Nobody Here" & vbTab & vbTab & "*None" & vbTab & "3")
         ' The Create button searches talreVo in v10 XML only (getXMLOnly), so it runs against a v10 server.
         Using talreVo As New TalrevoInstance(v10Only:=True)
             Dim gui = SetupTests.startedGui(talreVo.Host)
@@ -220,6 +227,8 @@ Public Class CardTests
                         mainForm().cb_talrevo_company.SelectedIndex = 0
                         press(Keys.Control Or Keys.Alt Or Keys.Shift Or Keys.D)
                         mainForm().DataTab.SelectedTab = mainForm().tabAdvanced
+                        mainForm().Button6.PerformClick()
+                        Assert.Contains(gui.Seen, Function(t) t = "No File Selected: Plesae select the file saved from a MYOB Export")
                         mainForm().Button4.PerformClick()
                         Assert.Equal(export, mainForm().txt_exportFileName.Text)
                         mainForm().rb_exportClient.Checked = True
@@ -238,7 +247,7 @@ Public Class CardTests
 
     <Fact>
     Public Sub MatchIDWizardWritesTheImportFileOfTheChosenCardKind()
-        Dim export = exportFile("Pipeline Supplies" & vbTab & vbTab & "4" & vbTab & "*None", "Copper & Co" & vbTab & vbTab & "5" & vbTab & "*None", "Nobody Here" & vbTab & vbTab & "6" & vbTab & "*None")
+        Dim export = exportFile("Pipeline Supplies" & vbTab & vbTab & "*None" & vbTab & "4", "Copper & Co" & vbTab & vbTab & "*None" & vbTab & "5", "Nobody Here" & vbTab & vbTab & "*None" & vbTab & "6")
         Using talreVo As New TalrevoInstance()
             Dim gui = SetupTests.startedGui(talreVo.Host)
             gui.Answers("Match ID Wizard") = Sub(f)
@@ -269,7 +278,7 @@ Public Class CardTests
         Dim db = newDataFile()
         Try
             ' One customer carries the Card ID of a talreVo client, the other a talreVo client's name under an unknown Card ID.
-            sql(db, "UPDATE Customers SET CardIdentification = 'CLI101' WHERE CardRecordID = 1; UPDATE Customers SET Name = 'O''Brien Builders', LastName = 'O''Brien Builders', FirstName = '', CardIdentification = 'CLI999' WHERE CardRecordID = 2")
+            sql(db, "UPDATE Customers SET CardIdentification = 'CLI101' WHERE CardRecordID = 1; UPDATE Customers SET Name = 'O''Brien Builders', LastName = 'O''Brien Builders', FirstName = '', CardIdentification = 'CLI999' WHERE CardRecordID = 2; UPDATE Customers SET Name = 'Nobody Here', LastName = 'Nobody Here', FirstName = '', CardIdentification = 'CLI998', IsInactive = 'N' WHERE CardRecordID = 3")
             Using talreVo As New TalrevoInstance()
                 Dim gui = SetupTests.startedGui(talreVo.Host)
                 Dim history As String = ""
@@ -282,6 +291,7 @@ Public Class CardTests
                         End Sub)
                 Assert.Contains("   => MYOB: Harbour View Cafe :: IS MATCHED TO :: talreVo: Bayside Cafe By MYOB Card ID: CLI101", history)
                 Assert.Contains("   => MYOB: O'Brien Builders :: IS MATCHED TO :: talreVo: O'Brien Builders By MYOB Card Name: O'Brien Builders", history)
+                Assert.Contains("   => NO MATCH FOUND FOR MYOB: Nobody Here", history)
                 Assert.Contains("Customers in MYOB with LastName starting with z", history)
             End Using
         Finally

@@ -111,6 +111,7 @@ Public Class PostingTests
                          Assert.Contains(":: Invoice ::  (1001) ::  [Verified OK]", p.Log)
                          Assert.Equal("00001001 00001002", sql(db, "select group_concat(InvoiceNumber order by 1 separator ' ') from Sales"))
                          Assert.Equal("2", sql(db, "select count(*) from Import_Service_Sales where InvoiceNumber = '1001'"))
+                         Assert.Equal("-50 -55", sql(db, "select concat(ExTaxAmount, ' ', IncTaxAmount) from Import_Service_Sales where InvoiceNumber = '1002'"))
                          Assert.Empty(p.Left)
                      End Sub)
     End Sub
@@ -133,7 +134,7 @@ Public Class PostingTests
     Public Sub PostSupplierInvoicesAndCredits()
         withDataFile(Sub(db, talreVo)
                          Dim p = post(db, talreVo, "cb_suppliers cb_sup_inv")
-                         Assert.Equal("PS-8841 SUP201 200 PS-8850 SUP201 40", sql(db, "select group_concat(SupplierInvoiceNumber, ' ', CardIdentification, ' ', TotalLines order by 1 separator ' ') from Purchases P join Suppliers S using (CardRecordID)"))
+                         Assert.Equal("PS-8841 SUP201 200 PS-8850 SUP201 -40", sql(db, "select group_concat(SupplierInvoiceNumber, ' ', CardIdentification, ' ', TotalLines order by 1 separator ' ') from Purchases P join Suppliers S using (CardRecordID)"))
                          Assert.Empty(p.Left)
                      End Sub)
     End Sub

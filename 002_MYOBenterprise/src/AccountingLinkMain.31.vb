@@ -29,6 +29,7 @@ Partial Public Class AccountingLinkMain
         Dim exportEmployee As Boolean = rb_exportEmployee.Checked.ToString
 
         Dim MYOBFileLocation As String = txt_exportFileName.Text
+        If MYOBFileLocation <> "" Then
         Dim myob_dir As New DirectoryInfo(MYOBFileLocation)
         Dim dir As String = myob_dir.Parent.FullName
 
@@ -82,14 +83,13 @@ Partial Public Class AccountingLinkMain
         '
         'Populate Card ID numbers
         '
-        If MYOBFileLocation <> "" Then
 
             If File.Exists(MYOBFileLocation) Then
 
                 Dim objReader As StreamReader
                 objReader = File.OpenText(MYOBFileLocation)
-                ' Splitting on LF alone leaves a trailing CR on each line, which is why the name
-                ' fields strip CR below.
+                ' Splitting on LF alone leaves a trailing CR on each line; it is dropped before the
+                ' line is split into its fields.
                 Dim arrText() As String = objReader.ReadToEnd().Split(ControlChars.Lf)
                 objReader.Close()
                 lineLength = 0
@@ -99,7 +99,7 @@ Partial Public Class AccountingLinkMain
                     ' tab-free lines and lines whose first column is empty (tab at index 0) are
                     ' skipped and not counted.
                     If lineRecord.IndexOf(vbTab) > 0 Then
-                        Dim lineRecordSplit() As String = lineRecord.Split(ControlChars.Tab)
+                        Dim lineRecordSplit() As String = lineRecord.Replace(ControlChars.Cr, "").Split(ControlChars.Tab)
                         ' lineLength counts used lines, so 0 means the header row, which never
                         ' produces output.
                         If lineLength = 0 Then
@@ -451,6 +451,8 @@ Partial Public Class AccountingLinkMain
                 Dim arrText() As String = objReader.ReadToEnd().Split(ControlChars.Lf)
                 objReader.Close()
                 Dim lineCount As Integer = 0
+                ProgressBar2.Maximum = 100
+                ProgressBar2.Value = 0
                 For Each lineRecord As String In arrText
                     Application.DoEvents()
                     If lineRecord.IndexOf(vbTab) > 0 Then

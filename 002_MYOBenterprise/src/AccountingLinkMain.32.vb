@@ -386,9 +386,8 @@ Partial Public Class AccountingLinkMain
                             End If
                         End If
 
-                        ' This becomes True only when the name lookup returns results and the last
-                        ' one has an empty contact name. An empty result list leaves it False, so
-                        ' no NO MATCH line is written for that customer.
+                        ' This becomes True when the name lookup returns no results, or when the
+                        ' last one has an empty contact name; the customer then gets a NO MATCH line.
                         Dim nonameexists As Boolean = False
                         If tryName Then
                             Dim thisJob2 As Collections.Generic.IList(Of AccRecResult) = New Collections.Generic.List(Of AccRecResult)
@@ -406,6 +405,8 @@ Partial Public Class AccountingLinkMain
                                         nonameexists = True
                                     End If
                                 Next
+                            Else
+                                nonameexists = True
                             End If
                         End If
 
