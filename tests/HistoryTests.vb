@@ -5,8 +5,8 @@ Imports MYOBenterprise
 <Collection("gui")>
 Public Class HistoryTests
 
-    ''' <summary>A key press as the form receives it (KeyPreview sends every key to the form's KeyDown first).</summary>
-    Private Shared Function todaysLog(gui As Gui) As String
+    ''' <summary>The program's log file of today in the run's settings folder.</summary>
+    Friend Shared Function todaysLog(gui As Gui) As String
         Return Path.Combine(gui.SettingsFolder, "Logs", Now.ToString("yyyy-MM-dd") & ".log")
     End Function
 

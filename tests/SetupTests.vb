@@ -128,7 +128,7 @@ Public Class SetupTests
                         Assert.Equal("2", mainForm().company_ID)
                         Assert.Equal("2", setting(gui, talreVo.Host, "SELECTED_COMPANY"))
                         Assert.Equal("Settings for " & talreVo.Host & " Ridge Electrical", mainForm().lbl_selectedCompany.Text)
-                        Assert.DoesNotContain("Error reading saved settings", File.ReadAllText(Path.Combine(gui.SettingsFolder, "Logs", Now.ToString("yyyy-MM-dd") & ".log")))
+                        Assert.DoesNotContain("Error reading saved settings", File.ReadAllText(HistoryTests.todaysLog(gui)))
 
                         mainForm().cb_talrevo_company.SelectedIndex = -1
                         Assert.Contains(gui.Seen, Function(title) title.EndsWith("You have to select a company."))
