@@ -393,7 +393,7 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub ForcedOdbcDriverIsSavedUsedAndRestoredAndRoamingIsSaved()
+    Public Sub ForcedOdbcDriverIsSavedUsedAndRestoredAndRoamingSettingsHold()
         Dim gui = startedGui()
         gui.Run(Sub()
                     mainForm().Show()
@@ -406,21 +406,35 @@ Public Class SetupTests
                     Assert.Equal("NZ", mainForm().globalCountry)
                     mainForm().Close()
                 End Sub)
-        gui.Run(Sub()
-                    mainForm().Show()
-                    Assert.True(mainForm().cb_forceODBCVersion.Checked)
-                    Assert.Equal("MYONZ0901", mainForm().sb_forceODBCVersion.SelectedItem)
-
-                    Dim config = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-                    Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.GetDirectoryName(gui.SettingsFolder))
-                    Try
+        Dim config = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetDirectoryName(gui.SettingsFolder), "roaming"))
+        Try
+            gui.Run(Sub()
+                        mainForm().Show()
+                        Assert.True(mainForm().cb_forceODBCVersion.Checked)
+                        Assert.Equal("MYONZ0901", mainForm().sb_forceODBCVersion.SelectedItem)
                         mainForm().cb_roaming.Checked = True
                         Assert.Equal("True", setting(gui, "VERSION", "UseRoamingSettings"))
                         Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\talreVo", mainForm().settingsPath)
-                    Finally
-                        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
-                    End Try
-                End Sub)
+                        mainForm().cb_forceODBCVersion.Checked = False
+                        mainForm().Close()
+                    End Sub)
+            gui.Run(Sub()
+                        mainForm().Show()
+                        Assert.True(mainForm().cb_roaming.Checked)
+                        Assert.False(mainForm().cb_forceODBCVersion.Checked)
+                        mainForm().cb_roaming.Checked = False
+                        mainForm().Close()
+                    End Sub)
+            gui.Run(Sub()
+                        mainForm().Show()
+                        Assert.False(mainForm().cb_roaming.Checked)
+                        Assert.Equal(gui.SettingsFolder, mainForm().settingsPath.Replace("\", "/"))
+                        Assert.False(mainForm().cb_forceODBCVersion.Checked)
+                    End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+        End Try
     End Sub
 
     <Fact>

@@ -197,6 +197,7 @@ Partial Public Class AccountingLinkMain
         Application.AddMessageFilter(New PasswordPromptFilter())
         path = common.get_path()
         CheckBox2_CheckedChanged_2(cb_roaming, e)
+        cb_roaming.Checked = common.iniLoad("VERSION", "UseRoamingSettings").ToString.ToLower = "true"
         Log_file_Dir = settingsPath & "\Logs\"
         IO.Directory.CreateDirectory(Log_file_Dir)
         is64BitProcess = Environment.Is64BitProcess

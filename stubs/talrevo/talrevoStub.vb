@@ -386,8 +386,9 @@ Module Server
     End Function
 
     ' One element per line; Departments/Invoices/FinanceFee become repeated children, job sections are
-    ' flattened into departments carrying their <Section>.
-    Private Sub RowXml(kind As String, r As JObject, l As List(Of String))
+    ' flattened into departments carrying their <Section>. v10 sends no supplier-invoice Type: a credit's
+    ' department amounts go negative, which is how its clients tell a credit.
+    Private Sub RowXml(kind As String, r As JObject, l As List(Of String), Optional negative As Boolean = False)
         For Each prop In r.Properties()
             Dim n As String = prop.Name
             If n = "CompanyID" OrElse n = "Exported" OrElse (kind = "InventoryJournal" AndAlso n = "JournalNo") Then Continue For
@@ -403,7 +404,7 @@ Module Server
                     Else
                         Dim tag As String = If(n = "Invoices", "Invoice", If(n = "FinanceFee", "FinanceFeeBreakdown", "Department"))
                         l.Add("<" & tag & ">")
-                        RowXml(kind, item, l)
+                        RowXml(kind, item, l, kind = "AccPayInvoice" AndAlso CStr(r("Type")).Contains("Credit"))
                         l.Add("</" & tag & ">")
                     End If
                 Next
@@ -414,8 +415,9 @@ Module Server
             Else
                 Dim tag As String = If(xmlNames.ContainsKey(n), xmlNames(n), n)
                 If kind = "AccPayInvoice" AndAlso n = "Type" Then tag = "InvoiceType"
+                Dim value As Object = If(negative AndAlso n.StartsWith("Amount"), -CDbl(prop.Value), prop.Value)
                 ' A v10 client's ID is its MYOB card ID, "CLI" and the number (as InsertCustomer replies).
-                l.Add(El(tag, If(kind = "AccRecContact" AndAlso n = "AccRecContactID", "CLI" & CStr(prop.Value), prop.Value)))
+                l.Add(El(tag, If(kind = "AccRecContact" AndAlso n = "AccRecContactID", "CLI" & CStr(value), value)))
             End If
         Next
     End Sub
