@@ -113,6 +113,7 @@ Partial Public Class AccountingLinkMain
         ' CardIdentification and CreditLimit come last, at ordinals 35 and 36, so any change to
         ' this select list must shift the GetString and GetDouble indexes below.
         sql = "select C.CardRecordID, C.Name, C.IsInactive, C.ABN, C.IsIndividual, C.LastName, C.FirstName, A.StreetLine1, A.City, A.State, A.Postcode, A.Country, A.Phone1, A.Phone2, A.Phone3, A.Fax, A.Email, A.WWW, A.StreetLine2, A.StreetLine3, A.StreetLine4, A2.StreetLine1, A2.City, A2.State, A2.Postcode, A2.Country, A2.Phone1, A2.Phone2, A2.Phone3, A2.Fax, A2.Email, A2.WWW, A2.StreetLine2, A2.StreetLine3, A2.StreetLine4, C.CardIdentification, C.CreditLimit from Customers C LEFT OUTER JOIN Address A ON C.CardRecordID = A.CardRecordID LEFT OUTER JOIN Address A2 ON C.CardRecordID = A2.CardRecordID where C.IsInactive = 'N' and (A.CardRecordID = NULL or A.location = 1) and (A2.CardRecordID = NULL or A2.location = 2)"
+        Try
         command = New OdbcCommand(sql, m_objOdbcConn)
         adapter = New OdbcDataAdapter
         adapter.SelectCommand = command
@@ -597,6 +598,10 @@ Partial Public Class AccountingLinkMain
             End If
         End While
         reader.Close()
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If command IsNot Nothing Then command.Dispose()
+        End Try
 
         ' The returned list holds only customers from passes one to four that passed the skip
         ' filter.
