@@ -36,6 +36,7 @@ Partial Public Class AccountingLinkMain
         adapter.SelectCommand = command
 
         reader = command.ExecuteReader()
+        Try
         While reader.Read() = True
             Dim newSupplier As MYOBSupplier
             newSupplier = New MYOBSupplier()
@@ -109,7 +110,10 @@ Partial Public Class AccountingLinkMain
 
 
         End While
-        reader.Close()
+        Finally
+            reader.Close()
+            command.Dispose()
+        End Try
 
         queryString = "select S.CardRecordID, S.Name, S.BankAccountName, S.BSBCode, S.BankAccountNumber, S.IsInactive, S.ABN, S.IsIndividual, S.LastName, S.FirstName, S.CardIdentification " +
                           "from Suppliers S where S.IsInactive = 'N'"
@@ -573,12 +577,18 @@ Partial Public Class AccountingLinkMain
 
 
             responseXML = responseXMLreader.ReadToEnd()
+            responseXMLreader.Close()
             responseFromServer.Close()
             If responseXML <> "" Then
                 Dim oJson As JObject = JObject.Parse(responseXML)
                 Dim output = oJson("result")
-                returnValue = "CLI" + output.ToString
-                totalCustomersExported += 1
+                If output IsNot Nothing Then
+                    returnValue = "CLI" + output.ToString
+                    totalCustomersExported += 1
+                Else
+                    txttoadd = "Error getting response from talreVo: " + responseXML
+                    common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
+                End If
             Else
                 txttoadd = "Error getting response from talreVo: No Response Returned"
                 common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
