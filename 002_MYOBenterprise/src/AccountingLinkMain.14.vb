@@ -78,8 +78,9 @@ Partial Public Class AccountingLinkMain
                     globalCountry = "AU"
                 End If
                 ' The NZ tests come after the AU 0801 and 0901 tests, so an NZ driver replaces
-                ' those names together with the country. MYOAU1001 and the 2011 driver are tested
-                ' later; they replace the NZ name but leave the country as NZ.
+                ' those names together with the country. MYOAU1001 is tested later and replaces
+                ' both the NZ name and the country; the 2011 driver replaces the NZ name but
+                ' leaves the country as NZ.
                 If InStr(regString, "MYONZ0801") <> 0 Then
                     odbc_version = "MYONZ0801"
                     globalCountry = "NZ"
@@ -88,10 +89,10 @@ Partial Public Class AccountingLinkMain
                     odbc_version = "MYONZ0901"
                     globalCountry = "NZ"
                 End If
-                ' This match sets no globalCountry. The country stays as an earlier match in this
-                ' list set it. If nothing else matched, it stays as it was before the call.
+                ' This match sets globalCountry to AU, replacing any country an earlier match set.
                 If InStr(regString, "MYOAU1001") <> 0 Then
                     odbc_version = "MYOAU1001"
+                    globalCountry = "AU"
                 End If
                 ' Tested last, so when it is allowed the 2011 driver wins over every older driver
                 ' found above.
@@ -123,6 +124,10 @@ Partial Public Class AccountingLinkMain
                 common.writeLogToTalreVo("", "Warning", txttoadd, 8, "")
                 odbc_version = "MYOAU0901"
                 globalCountry = "AU"
+            Finally
+                If connectionRegKey IsNot Nothing Then
+                    connectionRegKey.Close()
+                End If
             End Try
         End If
 
