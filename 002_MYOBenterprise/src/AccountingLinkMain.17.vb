@@ -171,11 +171,14 @@ Partial Public Class AccountingLinkMain
         ' Exit Try skips the error count. This applies only outside test mode. In test mode they
         ' fall through and are logged and counted like any other error.
         If (rawError = "Employment Category blank; Permanent substituted." Or rawError = "Default Superannuation Fund not found; ignored") And cb_testmode.Checked = False Then
+          m_objOdbcCmd.Transaction.Commit()
+          m_objOdbcConn.Close()
+          If debug = True Then common.write_debug("SQL Connection #3 Closed")
           Dim tmp_val As New Collections.Specialized.NameValueCollection
           If V11 Then
             tmp_val = search_data.v11Flag("Employees", RegexObj.Replace(RecordNumber, ""))
           Else
-            tmp_val = search_data.v10Flag("Employee", RecordNumber)
+            tmp_val = search_data.v10Flag("Employee", "EMP" & RecordNumber)
           End If
           If tmp_val("Warning") <> "" Then
             common.writeLogToTalreVo(TaskName & " - " & RecordNumber, "Client", tmp_val("Warning"), If(tmp_val("Flagged") = "1", 6, 7), "")
@@ -539,6 +542,8 @@ Partial Public Class AccountingLinkMain
         Else
           lbl_emp_error.BackColor = Color.White
         End If
+        m_objOdbcConn.Close()
+        If debug = True Then common.write_debug("SQL Connection #3 Closed")
       End Try
     Next
 lbl_search1:
