@@ -133,8 +133,8 @@ Partial Public Class AccountingLinkMain
                                     If debug Then common.write_debug("SQL Connection #5 Open")
                                     ' One connection is opened for each exported row. If anything
                                     ' from here to ExecuteNonQuery throws, Commit and the Close
-                                    ' below are skipped, and the OdbcException handler closes the
-                                    ' connection itself.
+                                    ' below are skipped, and the exception handlers close the
+                                    ' connection themselves.
                                     m_objOdbcConn.Open()
                                     Dim trans As OdbcTransaction = m_objOdbcConn.BeginTransaction()
                                     Command.Transaction = trans
@@ -207,16 +207,18 @@ Partial Public Class AccountingLinkMain
                         End If
                     End If
                 Catch ex As OdbcException
-                    ' VB binds And tighter than Or, so this test reads as " ignored" found, or the
-                    ' tax-code default message found while not in test mode. InStr returns a
-                    ' position, and any nonzero position counts as true. A message containing "
-                    ' ignored" takes this path even in test mode. In test mode the tax-code
-                    ' message is reported as an error below.
-                    If InStr(GetADONETError(ex), " ignored") Or InStr(ex.Message, "Tax code missing; default code used") And Not cb_testmode.Checked Then
+                    ' The parentheses make this test read as " ignored" found or the tax-code
+                    ' default message found, in either case only while not in test mode. InStr
+                    ' returns a position, and any nonzero position counts as true. In test mode
+                    ' either message is reported as an error below.
+                    If (InStr(GetADONETError(ex), " ignored") Or InStr(ex.Message, "Tax code missing; default code used")) And Not cb_testmode.Checked Then
                         ' A message matched above is handled as a posted record with a warning.
                         ' The flag routine runs and the error counter is not raised. The Exported
                         ' log and verification never happen, because the steps after the failing
-                        ' call were skipped.
+                        ' call were skipped. The open transaction is committed here first.
+                        If Command.Transaction IsNot Nothing AndAlso Command.Transaction.Connection IsNot Nothing Then
+                            Command.Transaction.Commit()
+                        End If
                         Dim warn_flag As New System.Collections.Specialized.NameValueCollection
                         If V11 Then
                             warn_flag = Search_Data.v11Flag("Invoices", RegexObj.Replace(RecordNumber, ""))
@@ -630,6 +632,7 @@ Partial Public Class AccountingLinkMain
                     ' then continues with the next row.
                     txttoadd = "Error Posting: " & ex.Message
                     common.writeLogToTalreVo(RecordNumber, "Invoice", txttoadd, 3, "")
+                    m_objOdbcConn.Close()
                     lbl_inv_error.Text = lbl_inv_error.Text + 1
                     If lbl_inv_error.Text >= 1 Then
                         lbl_inv_error.BackColor = Color.Red
