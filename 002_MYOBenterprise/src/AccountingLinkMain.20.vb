@@ -601,9 +601,9 @@ Partial Public Class AccountingLinkMain
                             missing_inv_check = check_for_missing_invoices(invoicenumbersplit)
                             ' This grows the run-wide list that is reset at the start of the
                             ' method. Example: length 1 plus a 3-entry result gives upper bound 0
-                            ' + 2 = 2, a length of 3.
-                            ReDim Preserve all_missing_invoices(all_missing_invoices.Length - 1 + missing_inv_check.Length - 1)
-                            Array.Copy(missing_inv_check, all_missing_invoices, missing_inv_check.Length)
+                            ' + 3 = 3, a length of 4, with the new entries placed after the old.
+                            ReDim Preserve all_missing_invoices(all_missing_invoices.Length - 1 + missing_inv_check.Length)
+                            Array.Copy(missing_inv_check, 0, all_missing_invoices, all_missing_invoices.Length - missing_inv_check.Length, missing_inv_check.Length)
                             ' Only results of 2 or more entries name invoices: 2 entries is worded
                             ' as one invoice, more as several. Anything shorter gives the generic
                             ' message, and entries that are Nothing are skipped.
