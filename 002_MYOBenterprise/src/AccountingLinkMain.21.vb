@@ -143,7 +143,7 @@ Partial Public Class AccountingLinkMain
             End If
         Catch ex As Exception
             MYOBConnectionDupCheck.Close()
-            Return "no"
+            Throw
 
         End Try
     End Function
