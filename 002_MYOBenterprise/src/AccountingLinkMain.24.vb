@@ -249,8 +249,9 @@ Partial Public Class AccountingLinkMain
                         common.writeLogToTalreVo(recNum & " (Contractor Invoice ID: " & receiptNO & ")", taxType, tmpResults("Warning"), If(tmpResults("Flagged") = "1", 6, 7), "")
                         If debug = True Then common.write_debug(tmpName & " " & tmpResults("Warning"))
                     End If
-                    ' Closes the connection opened for the failed posting. The Else path does the
-                    ' same further down.
+                    ' Commits the posting the driver only warned about, then closes the connection.
+                    ' The Else path closes the connection further down.
+                    cmd.Transaction.Commit()
                     m_objOdbcConn.Close()
                 Else
                     ' Keeps only the text after the last "ODBC]". For example, "...ODBC] - Invalid
@@ -616,6 +617,7 @@ Partial Public Class AccountingLinkMain
                 ' next row.
                 txttoadd = "Error Posting: " & ex.Message
                 common.writeLogToTalreVo(recNum, taxType, txttoadd, 3, "")
+                m_objOdbcConn.Close()
                 lbl_coninv_error.Text = lbl_coninv_error.Text + 1
 
                 If lbl_coninv_error.Text >= 1 Then
