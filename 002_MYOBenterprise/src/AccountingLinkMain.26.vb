@@ -847,6 +847,8 @@ Partial Public Class AccountingLinkMain
                     lbl_jobs_error.BackColor = Color.White
                 End If
 
+                ' Closes the connection if it was left open, so the next exported row can Open it again.
+                m_objOdbcConn.Close()
             End Try
         Next
 
