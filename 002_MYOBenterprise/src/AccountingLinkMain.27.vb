@@ -136,6 +136,13 @@ Partial Public Class AccountingLinkMain
                 End If
                 ProgressBar3.Value = ProgressBar3.Value + 1
 
+                journal_id = ""
+                date_issued = ""
+                description = ""
+                inventory_account_no = ""
+                account_no = ""
+                amount = ""
+
                 If nodes(i).SelectSingleNode("./JournalNo") IsNot Nothing Then
                     journal_id = nodes(i).SelectSingleNode("./JournalNo").InnerText
                 End If
@@ -238,10 +245,12 @@ Partial Public Class AccountingLinkMain
                                 ProgressBar3.Value = ProgressBar3.Value + 1
 
                                 If value_done = False Then
-                                    'remove any trailing 0's
-                                    amount = amount.TrimEnd("0"c)
-                                    'remove any trailing .'s
-                                    amount = amount.TrimEnd("."c)
+                                    If InStr(amount, ".") <> 0 Then
+                                        'remove any trailing 0's
+                                        amount = amount.TrimEnd("0"c)
+                                        'remove any trailing .'s
+                                        amount = amount.TrimEnd("."c)
+                                    End If
                                     id2 = reader2(0)
                                     If amount = id2 Then
                                         lbl_fix_action.Text = "Fixing Journal " & journal_id
@@ -312,6 +321,7 @@ Partial Public Class AccountingLinkMain
                                         Catch ex1 As Exception
                                             Dim msg1 As String = "Error 4: " & ex1.Message
                                             common.writeLogToTalreVo(journal_id, "Inventory Journal", msg1, 3, "")
+                                            value_exists = False
                                             m_objOdbcConn4.Close()
                                         End Try
 
