@@ -524,6 +524,7 @@ Partial Public Class AccountingLinkMain
                 Else
                     lbl_inventory_error.BackColor = Color.White
                 End If
+                m_objOdbcConn.Close()
             End Try
         Next
         ' Runs once after the loop, including when the stop request ended it early.
