@@ -155,7 +155,7 @@ Partial Public Class AccountingLinkMain
                 ' already found in it by InStr is another line of the same payment. Such a line is
                 ' removed from the header and ticked totals so that each payment counts once. For
                 ' example, two rows with reference P1 give headercount 1, not 2.
-                If InStr(name_t, tmp_pay) <> 0 Then
+                If InStr(name_t & " ", " " & tmp_pay & " ") <> 0 Then
                     headercount -= 1
                     If dgvcb.Value = True Then
                         total_t -= 1
@@ -176,7 +176,7 @@ Partial Public Class AccountingLinkMain
                 Dim tmp_pay As String = dgvcellrefnum.Value
                 ' This is the same repeat check as above, so unselected payment lines also count
                 ' once in the totals.
-                If InStr(name_t, tmp_pay) <> 0 Then
+                If InStr(name_t & " ", " " & tmp_pay & " ") <> 0 Then
                     headercount -= 1
                     If dgvcb.Value = True Then
                         total_t -= 1
