@@ -73,6 +73,7 @@ Partial Public Class AccountingLinkMain
                     txttoadd = "No companies returned."
                     common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
                     If debug = True Then common.write_debug("No companies returned. Please call Examplesoft support.") 'for debig
+                    Call hide_loading_panel()
                     Exit Sub
                 End If
                 If InStr(response, "Account details specified are incorrect") <> 0 Then
@@ -80,10 +81,12 @@ Partial Public Class AccountingLinkMain
                     txttoadd = "Account details specified are incorrect"
                     common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
                     If debug = True Then common.write_debug("Communications check with talreVo Failed - Incorrect username/password specified.") 'for debig
+                    Call hide_loading_panel()
                     Exit Sub
                 End If
             Catch ex As Exception
                 MsgBox(ex.Message)
+                Call hide_loading_panel()
                 Exit Sub
             End Try
         End If
@@ -243,7 +246,7 @@ Partial Public Class AccountingLinkMain
 
         '#################################################################################################################
 
-        Dim rowcount_loaded As Int16 = dgv_view_data.Rows.Count
+        Dim rowcount_loaded As Integer = dgv_view_data.Rows.Count
 
         'COUNT THE HARD WAY
         Call count_datagrid(False)
@@ -291,10 +294,13 @@ Partial Public Class AccountingLinkMain
         Dim myXML As String = myNameValuecollection.Item("JSON")
         If V11 = False Then
             Try
-                Dim sb As StringBuilder = New StringBuilder(myXML)
+                Dim sb As StringBuilder = New StringBuilder()
                 Dim sw As StringWriter = New StringWriter(sb)
                 Dim xtw As XmlTextWriter = New XmlTextWriter(sw)
                 xtw.Formatting = Formatting.Indented
+                Dim xdoc As New XmlDocument()
+                xdoc.LoadXml(myXML)
+                xdoc.WriteTo(xtw)
                 xtw.Flush()
                 myXML = sw.ToString()
                 sw.Close()
@@ -463,7 +469,7 @@ Partial Public Class AccountingLinkMain
         End If
         If rb_vd_jobs.Checked = True Then type1 = "Job"
         If CheckBox1.Checked = False Then
-            For i As Int16 = 0 To dgv_view_data.RowCount - 1
+            For i As Integer = 0 To dgv_view_data.RowCount - 1
                 If type1 <> "" Then
                     If dgv_view_data.Item(0, i).Value = type1 And dgv_view_data.Item(3, i).ReadOnly = False Then
                         dgv_view_data.Item(3, i).Value = "False"
@@ -481,7 +487,7 @@ Partial Public Class AccountingLinkMain
             Next
         End If
         If CheckBox1.Checked = True Then
-            For i As Int16 = 0 To dgv_view_data.RowCount - 1
+            For i As Integer = 0 To dgv_view_data.RowCount - 1
                 If type1 <> "" Then
                     If dgv_view_data.Item(0, i).Value = type1 And dgv_view_data.Item(3, i).ReadOnly = False Then
                         dgv_view_data.Item(3, i).Value = "True"
