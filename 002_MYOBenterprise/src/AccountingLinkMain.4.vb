@@ -23,6 +23,8 @@ Partial Public Class AccountingLinkMain
         Dim keyToCopy As Microsoft.Win32.RegistryKey = ParentKey.OpenSubKey(keyNameToCopy)
 
         RecurseCopyKey(keyToCopy, newKey)
+        keyToCopy.Close()
+        newKey.Close()
 
         Return True
 
@@ -53,7 +55,7 @@ Partial Public Class AccountingLinkMain
         'Copy current level values
         For Each name As String In sourceKey.GetValueNames()
 
-            Dim objValue As Object = sourceKey.GetValue(name)
+            Dim objValue As Object = sourceKey.GetValue(name, Nothing, Microsoft.Win32.RegistryValueOptions.DoNotExpandEnvironmentNames)
             ' Passing the stored kind keeps types such as ExpandString or MultiString. Without it,
             ' SetValue would infer the kind from the .NET type of the value.
             Dim valKind As Microsoft.Win32.RegistryValueKind = sourceKey.GetValueKind(name)
@@ -68,6 +70,8 @@ Partial Public Class AccountingLinkMain
 
 
             RecurseCopyKey(subSourceKey, subDestinationKey)
+            subSourceKey.Close()
+            subDestinationKey.Close()
         Next
 
         Return True
