@@ -127,11 +127,11 @@ Partial Public Class AccountingLinkMain
                 Try
                     ' The MYOB entries are stored per host and company, so each company can point
                     ' at its own accounting file and login.
-                    common.iniSave(Host + "_" + selectedCompany, "MYOB_UN", myob_username)
-                    common.iniSave(Host + "_" + selectedCompany, "MYOB_PASS", enc_myob_pass)
-                    common.iniSave(Host + "_" + selectedCompany, "MYOB_DATAFILE", myob_datafile)
-                    common.iniSave(Host + "_" + selectedCompany, "MYOB_EXE", myob_exe)
-                    common.iniSave(Host + "_" + selectedCompany, "MYOB_COMPANY_NAME", myob_company_name)
+                    If Not myob_username = Nothing Then common.iniSave(Host + "_" + selectedCompany, "MYOB_UN", myob_username)
+                    If Not enc_myob_pass = Nothing Then common.iniSave(Host + "_" + selectedCompany, "MYOB_PASS", enc_myob_pass)
+                    If Not myob_datafile = Nothing Then common.iniSave(Host + "_" + selectedCompany, "MYOB_DATAFILE", myob_datafile)
+                    If Not myob_exe = Nothing Then common.iniSave(Host + "_" + selectedCompany, "MYOB_EXE", myob_exe)
+                    If Not myob_company_name = Nothing Then common.iniSave(Host + "_" + selectedCompany, "MYOB_COMPANY_NAME", myob_company_name)
                 Catch ex As Exception
                     'fall back for old configs
                     Try
