@@ -74,6 +74,7 @@ Partial Public Class AccountingLinkMain
             Dim responseStream As StreamReader = New StreamReader((response.GetResponseStream), System.Text.Encoding.ASCII)
 
             Dim response_string As String = responseStream.ReadToEnd()
+            responseStream.Close()
             response.Close()
             response_string = response_string.Substring(response_string.IndexOf("<"))
 
