@@ -51,7 +51,7 @@ Partial Public Class AccountingLinkMain
                         dp_jobs.Visible = True
                     End If
 
-                Case "cb_contractors"
+                Case "cb_contractors", "cb_suppliers"
                     rb_vd_suppliers.Enabled = True
                 ' Category tracking, tracking and inventory are mutually exclusive: ticking one
                 ' disables the other two, and unticking it re-enables them.
@@ -89,7 +89,7 @@ Partial Public Class AccountingLinkMain
                             .Description = "Open Directory to Save Export File to"
                             .RootFolder = System.Environment.SpecialFolder.Personal
                             .ShowNewFolderButton = True
-                            If .ShowDialog() <> Windows.Forms.DialogResult.None Then
+                            If .ShowDialog() = Windows.Forms.DialogResult.OK Then
 
                                 If Not String.IsNullOrEmpty(Host) And Not String.IsNullOrEmpty(selectedCompany) Then
                                     common.iniSave(Host & "_" & selectedCompany, "PaymentDIR", .SelectedPath)
@@ -100,6 +100,8 @@ Partial Public Class AccountingLinkMain
                                     ' write because Host or company is empty.
                                     pressedCB.Checked = False
                                 End If
+                            Else
+                                pressedCB.Checked = False
                             End If
                         End With
                     End If
@@ -107,6 +109,8 @@ Partial Public Class AccountingLinkMain
             End Select
         Else
             Select Case pressedCB.Name
+                Case "cb_employees"
+                    cb_invoice_salesperson.Visible = False
                 Case "cb_invoices"
                     rb_vd_invoices.Enabled = False
                     cb_invoice_salesperson.Visible = False
@@ -153,9 +157,9 @@ Partial Public Class AccountingLinkMain
         End If
         fill_searchbox()
 
-        ' Unticking employees, contractors or suppliers has no case above; these checks disable
-        ' each view filter only once none of its feeding record types is ticked. Contractors feed
-        ' both the employees and the suppliers filter.
+        ' Unticking employees, contractors or suppliers leaves the view filters to these checks,
+        ' which disable each view filter only once none of its feeding record types is ticked.
+        ' Contractors feed both the employees and the suppliers filter.
         If cb_employees.Checked = False And cb_contractors.Checked = False Then
             rb_vd_employees.Enabled = False
         End If
@@ -738,6 +742,7 @@ Partial Public Class AccountingLinkMain
             reader2.Read()
             System.Windows.Forms.Application.DoEvents()
             myob_company_name = reader2.GetString(0)
+            reader2.Close()
 
 
             m_objOdbcConn.Close()
@@ -750,6 +755,7 @@ Partial Public Class AccountingLinkMain
             End If
         Catch ex As Exception
             connection_error = ex.Message.ToString()
+            m_objOdbcConn.Close()
             ' CancelAsync only sets CancellationPending; the failure itself is carried by
             ' connection_error.
             MYOBTest_worker.CancelAsync()
