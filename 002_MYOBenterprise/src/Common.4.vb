@@ -136,9 +136,10 @@ Partial Public Class Common
         Try
             ' The file is opened for append, and thisPath is joined without a separator, so it
             ' must already end with one.
-            Dim objWrite As New System.IO.StreamWriter(thisPath + thisFileName, True) ' rather than write this to the text box before each check write the value to a text file 
-            objWrite.WriteLine(line) ' write to the text file 
-            objWrite.Close()
+            Using objWrite As New System.IO.StreamWriter(thisPath + thisFileName, True) ' rather than write this to the text box before each check write the value to a text file 
+                objWrite.WriteLine(line) ' write to the text file 
+                objWrite.Close()
+            End Using
         Catch ex As Exception
             AccountingLinkMain.txttoadd = "Error writing CSV File: " + ex.Message
             writeLogToTalreVo("", "Error", AccountingLinkMain.txttoadd, 0, "")
@@ -199,9 +200,10 @@ Partial Public Class Common
                 System.IO.File.Delete(AccountingLinkMain.settingsPath + "\xmllog" + thistype + ".txt")
             End If
 
-            Dim objWrite As New System.IO.StreamWriter(AccountingLinkMain.settingsPath + "\xmllog" + thistype + ".txt") ' rather than write this to the text box before each check write the value to a text file 
-            objWrite.Write(outxml) ' write to the text file 
-            objWrite.Close()
+            Using objWrite As New System.IO.StreamWriter(AccountingLinkMain.settingsPath + "\xmllog" + thistype + ".txt") ' rather than write this to the text box before each check write the value to a text file 
+                objWrite.Write(outxml) ' write to the text file 
+                objWrite.Close()
+            End Using
 
             Search_Data.xml_save = ""
             If AccountingLinkMain.debug Then write_debug("-----------------------------")
