@@ -324,14 +324,14 @@ Partial Public Class Common
                                     deserializedObject = JsonConvert.DeserializeObject(Of AccPayResult)(result.ToString, serializer)
                                     deserializedObject.json = result.ToString
                                     ' Only list responses are filtered by Type; a single-record
-                                    ' response is added unfiltered. A record with no Type throws
-                                    ' here and sends control to the Catch.
+                                    ' response is added unfiltered. A record with no Type is
+                                    ' skipped.
                                     If type.Contains("Suppliers") Then
-                                        If deserializedObject.Type.Contains("Supplier") Then
+                                        If deserializedObject.Type IsNot Nothing AndAlso deserializedObject.Type.Contains("Supplier") Then
                                             results.Add(deserializedObject)
                                         End If
                                     Else
-                                        If deserializedObject.Type.Contains("Contractor") Then
+                                        If deserializedObject.Type IsNot Nothing AndAlso deserializedObject.Type.Contains("Contractor") Then
                                             results.Add(deserializedObject)
                                         End If
                                     End If
@@ -1035,7 +1035,7 @@ Partial Public Class Common
                     If type2 = "ClientInvoice" Then type2 = "Invoice"
                     If type2 = "InventoryJournal" Then type2 = "InventoryJounal"
                     Dim nodes As XmlNodeList = xmlDoc.GetElementsByTagName(type2)
-                    If Not InStr("not found", xml_records) Then
+                    If InStr(xml_records, "not found") = 0 Then
                         ' Within this function the XML path only stores the text and counts
                         ' records. It does not fill the grid, set the progress bar maximum or call
                         ' the process_* methods.
