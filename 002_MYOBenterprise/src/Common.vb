@@ -345,7 +345,7 @@ Partial Public Class Common
         End Try
         AccountingLinkMain.V11 = False
 
-        If verArray("gen") >= "11" Then
+        If Val(verArray("gen")) >= 11 Then
             AccountingLinkMain.V11 = True
             ''' This bit of code is designed to announce / inform the talreVo api that the accounting link is connecting
             ''' it needs to publish details in a neutral way so the receiving end can decide what to do with it
@@ -430,11 +430,11 @@ Partial Public Class Common
             dataStream.Write(byteArray, 0, byteArray.Length)
             dataStream.Close()
 
-            Dim response As WebResponse = request.GetResponse()
-            Dim reader As New StreamReader(response.GetResponseStream(), System.Text.Encoding.UTF8)
-
-            ThisResult = reader.ReadToEnd()
-            response.Close()
+            Using response As WebResponse = request.GetResponse()
+                Using reader As New StreamReader(response.GetResponseStream(), System.Text.Encoding.UTF8)
+                    ThisResult = reader.ReadToEnd()
+                End Using
+            End Using
 
 
         Catch ex As Exception
