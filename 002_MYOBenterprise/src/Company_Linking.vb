@@ -47,6 +47,10 @@ Public Class Company_Linking
             i = (i + 1)
         End While
 
+        If regKey IsNot Nothing Then
+            regKey.Close()
+        End If
+
 
         ' Hidden, not closed, so the form keeps its grid values.
         Me.Hide()
