@@ -104,15 +104,16 @@ Partial Public Class Search_Data
             DateInfo.DateTimeFormat.ShortDatePattern = "dd\-MM\-yyyy"
         End If
 
-        ' An unparseable string is ignored and newValue becomes the current date, with warning
-        ' still empty, so the result does not show that parsing failed.
+        ' An unparseable string leaves newValue as the current date and sets warning, so the
+        ' result shows that parsing failed. An empty string gives the current date with no warning.
+        Dim dateWarning As String = ""
         Try
             thisDate = DateTime.Parse(thisString, DateInfo)
         Catch e As Exception
-
+            If thisString <> "" Then dateWarning = "WARNING - The date '" & thisString & "' could not be read" & vbNewLine
         End Try
         Dim result As New Specialized.NameValueCollection
-        result.Add("warning", "")
+        result.Add("warning", dateWarning)
         result.Add("oldValue", thisString)
         result.Add("newValue", thisDate.ToString("d", DateInfo.DateTimeFormat))
         Return result
@@ -227,7 +228,7 @@ Partial Public Class Search_Data
         ' Stays disabled until the search ends, because the DoEvents calls during the download
         ' would otherwise let a second click start another search.
         Button3.Enabled = False
-
+        Try
 
         Dim query_search As String = txt_search.Text
         If AccountingLinkMain.debug Then common.write_debug("Searching for '" & query_search & "'")
@@ -439,7 +440,7 @@ Partial Public Class Search_Data
         End If
 
         'Update the load data label
-        Dim dview_count As Short = AccountingLinkMain.dgv_view_data.Rows.Count
+        Dim dview_count As Integer = AccountingLinkMain.dgv_view_data.Rows.Count
         AccountingLinkMain.lbl_clients_loaded.Text = AccountingLinkMain.xml_client_count
         AccountingLinkMain.lbl_sup_loaded.Text = AccountingLinkMain.xml_supplier_count
         AccountingLinkMain.lbl_emp_loaded.Text = AccountingLinkMain.xml_employee_count
@@ -450,8 +451,10 @@ Partial Public Class Search_Data
         AccountingLinkMain.lbl_job_loaded.Text = AccountingLinkMain.xml_jobs_count
         AccountingLinkMain.lbl_inventory_loaded.Text = AccountingLinkMain.xml_journal_count
 
-        Button3.Enabled = True
         datatotalcount = 1
+        Finally
+            Button3.Enabled = True
+        End Try
     End Sub
 
 End Class
