@@ -34,10 +34,13 @@ Partial Public Class Search_Data
                 lbl_searhNote.Visible = False
                 gb_searchOptions.Visible = False
                 lbl_multiSearchNote.Visible = True
-            ' This case and the job date range case leave the three note and option controls as
-            ' the previous choice set them.
+            ' This case and the job date range case hide the three note and option controls, as
+            ' the other date range cases do.
             Case "Invoice by Date Range"
                 show_search_daterange("Client Invoices")
+                lbl_searhNote.Visible = False
+                gb_searchOptions.Visible = False
+                lbl_multiSearchNote.Visible = False
             Case "Payment by Number"
                 show_search_text("Payment Number")
                 lbl_searhNote.Visible = False
@@ -95,6 +98,9 @@ Partial Public Class Search_Data
                 lbl_multiSearchNote.Visible = True
             Case "Job by Date Range"
                 show_search_daterange("Jobs")
+                lbl_searhNote.Visible = False
+                gb_searchOptions.Visible = False
+                lbl_multiSearchNote.Visible = False
         End Select
     End Sub
     Private Sub txt_search_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txt_search.KeyPress
