@@ -273,11 +273,11 @@ Partial Public Class Search_Data
                             sqlJobStage = "100"
                         End If
                         sqlJobAddress = jobRecord.Site.SiteName
-                        ' A name over 25 characters is cut to its first 24, while a 25-character
+                        ' A name over 25 characters is cut to its first 25, while a 25-character
                         ' name is kept whole. Site and SiteName must not be Nothing, since Length
                         ' is read directly.
                         If sqlJobAddress.Length > 25 Then
-                            sqlJobAddress = sqlJobAddress.Substring(0, 24)
+                            sqlJobAddress = sqlJobAddress.Substring(0, 25)
                         End If
                         ' ProjectManger must not be Nothing, as its Length is read below. "-1" is
                         ' sent as an empty manager.
@@ -312,9 +312,9 @@ Partial Public Class Search_Data
                     If sqlJobManager.Length > 25 Then
                         sqlJobManager = sqlJobManager.Substring(0, 24)
                     End If
-                    ' Description must not be Nothing. Over 255 characters it is cut to 254.
+                    ' Description must not be Nothing. Over 255 characters it is cut to 255.
                     If jobRecord.Description.Length > 255 Then
-                        jobRecord.Description = jobRecord.Description.Substring(0, 254)
+                        jobRecord.Description = jobRecord.Description.Substring(0, 255)
                     End If
                     'Running Variables
                     Dim sqlStatement As String = ""
