@@ -211,7 +211,7 @@ Partial Public Class Search_Data
                         ' tax-free default. This runs before the credit negation and before zero
                         ' lines are skipped, so blank and zero lines still need a default.
                         If Department.TaxCode = "" Then
-                            If CDbl(Department.AmountExTax) <> CDbl(Department.AmountIncTax) Then
+                            If Department.AmountExTax <> "" AndAlso Department.AmountIncTax <> "" AndAlso CDbl(Department.AmountExTax) <> CDbl(Department.AmountIncTax) Then
                                 If String.IsNullOrEmpty(AccountingLinkMain.tb_taxInc.Text) Then
                                     AccountingLinkMain.txttoadd = "Cannot Continue.  A transaction using the Default Sales Tax Code has been found, but the Default Sales Tax Code has not being set on the setup page. "
                                     MsgBox(AccountingLinkMain.txttoadd, MsgBoxStyle.OkCancel, "Cannot Continue, No Default Sales Tax Code")
@@ -575,7 +575,7 @@ Partial Public Class Search_Data
                                                 datatotalcount += retrieved.Count
 
                                                 AccountingLinkMain.xml_client_count += retrieved.Count
-                                                AccountingLinkMain.ProgressBar1.Maximum = AccountingLinkMain.ProgressBar2.Maximum + retrieved.Count
+                                                AccountingLinkMain.ProgressBar1.Maximum = AccountingLinkMain.ProgressBar1.Maximum + retrieved.Count
 
                                                 process_client_v11(retrieved)
                                             End If
