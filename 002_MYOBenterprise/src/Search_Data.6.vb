@@ -104,11 +104,11 @@ Partial Public Class Search_Data
                         r.FinanceFeeAmount = 0
                         If Not r.FinanceFee Is Nothing Then
                             If r.FinanceFee.Count > 0 Then
+                                isError = False
+                                errorString = ""
                                 For Each rv In r.FinanceFee
                                     rv.TaxAmount = CDec(rv.AmountIncTax) - CDec(rv.AmountExTax)
                                     r.FinanceFeeAmount += CDec(rv.AmountIncTax)
-                                    isError = False
-                                    errorString = ""
                                     If rv.AccountNo = "" Then
                                         AccountingLinkMain.txttoadd = "Finance Charge Account Number is empty"
                                         common.writeLogToTalreVo("", "Validation Error", AccountingLinkMain.txttoadd, 3, "")
@@ -362,7 +362,7 @@ Partial Public Class Search_Data
                                         Else
                                             datatotalcount += res.Count
                                             AccountingLinkMain.xml_invoices_count += res.Count
-                                            AccountingLinkMain.ProgressBar1.Maximum = AccountingLinkMain.ProgressBar2.Maximum + res.Count
+                                            AccountingLinkMain.ProgressBar1.Maximum = AccountingLinkMain.ProgressBar1.Maximum + res.Count
                                             process_client_invoices_v11(res)
                                         End If
                                     End If
