@@ -704,7 +704,7 @@ Partial Public Class Search_Data
                         ' had no items.
                         update_label(True, x)
                         If additional <> "" Then
-                            common.writeLogToTalreVo("", type, additional.TrimEnd(ControlChars.Cr), 3, "")
+                            common.writeLogToTalreVo("", type, additional.TrimEnd(ControlChars.Cr, ControlChars.Lf), 3, "")
                         End If
 
                     End If
