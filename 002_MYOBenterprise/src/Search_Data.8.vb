@@ -202,8 +202,8 @@ Partial Public Class Search_Data
                         vals.Add("RecordNumber", jRes.JournalNoString)
 
                         ' Valid rows go in with the first flag True, so they are preselected for
-                        ' import.
-                        AccountingLinkMain.dgv_view_data.Rows.Add("Inventory", common.remove_tags(jRes.JournalNoString, False) & " " & jRes.DateIssued & " " & jRes.Description, True, False, jRes.JournalNoString, vals, "J")
+                        ' import. Any date warnings are shown in the row text.
+                        AccountingLinkMain.dgv_view_data.Rows.Add("Inventory", common.remove_tags(jRes.JournalNoString, False) & " " & jRes.DateIssued & " " & jRes.Description & If(warnings <> "", vbNewLine & warnings.TrimEnd(), ""), True, False, jRes.JournalNoString, vals, "J")
                         AccountingLinkMain.dgv_view_data.Rows(AccountingLinkMain.dgv_view_data.Rows.Count - 1).Cells(2).ReadOnly = True
                         AccountingLinkMain.dgv_view_data.Rows(AccountingLinkMain.dgv_view_data.Rows.Count - 1).Cells(3).ReadOnly = True
 
