@@ -256,30 +256,33 @@ Partial Public Class Search_Data
                     Dim currentSectionName As String = ""
                     Dim currentSectionResult As New JobSectionResult
                     If dept.SelectSingleNode("./Section") IsNot Nothing Then
-                        currentSectionResult.SectionName = dept.SelectSingleNode("./Section").Value
+                        currentSectionResult.SectionName = dept.SelectSingleNode("./Section").InnerText
                         If currentSectionResult.SectionName Is Nothing Then
                             currentSectionResult.SectionName = ""
                         End If
                     End If
                     If thisJobResult.Sections IsNot Nothing Then
+                        Dim sectionFound As Boolean = False
                         For Each jobsection As JobSectionResult In thisJobResult.Sections
                             Dim deptSectionName As String = ""
-                            If dept.SelectSingleNode("./Section").Value Is Nothing Then
+                            If dept.SelectSingleNode("./Section") Is Nothing Then
                                 deptSectionName = ""
                             Else
-                                deptSectionName = dept.SelectSingleNode("./Section").Value
+                                deptSectionName = dept.SelectSingleNode("./Section").InnerText
                             End If
                             If jobsection.SectionName = deptSectionName Then
                                 currentSectionResult = jobsection
                                 currentSectionResult.Departments.Add(thisDeptResult)
-
-                            Else
-                                Dim newDepts As IList(Of JobDepartmentResult) = New List(Of JobDepartmentResult)
-                                newDepts.Add(thisDeptResult)
-                                currentSectionResult.Departments = newDepts
-                                thisJobResult.Sections.Add(currentSectionResult)
+                                sectionFound = True
+                                Exit For
                             End If
                         Next
+                        If Not sectionFound Then
+                            Dim newDepts As IList(Of JobDepartmentResult) = New List(Of JobDepartmentResult)
+                            newDepts.Add(thisDeptResult)
+                            currentSectionResult.Departments = newDepts
+                            thisJobResult.Sections.Add(currentSectionResult)
+                        End If
                     Else
                         ' First department of the job: Sections is still Nothing, so the list
                         ' starts with this department's section.
