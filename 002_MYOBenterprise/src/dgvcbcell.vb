@@ -24,9 +24,9 @@ Class dgvcbcell
             ' glyph gives (100-13-1)/2 = 43.
             pos.Offset((cellBounds.Width - glyphsize.Width - 1) / 2, (cellBounds.Height - glyphsize.Height - 1) / 2)
 
-            ' Only a Boolean True draws checked. Nothing, DBNull or any other value draws
-            ' unchecked.
-            If True.Equals(Me.Value) Then
+            ' Only a painted value of True or CheckState.Checked draws checked. Nothing, DBNull
+            ' or any other value draws unchecked.
+            If True.Equals(formattedValue) OrElse CheckState.Checked.Equals(formattedValue) Then
                 CheckBoxRenderer.DrawCheckBox(graphics, pos, VisualStyles.CheckBoxState.CheckedDisabled)
             Else
                 CheckBoxRenderer.DrawCheckBox(graphics, pos, VisualStyles.CheckBoxState.UncheckedDisabled)
