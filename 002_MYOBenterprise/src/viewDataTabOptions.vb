@@ -12,7 +12,7 @@ Public Class viewDataTabOptions
     Public common As New Common
 
     ''' <summary>
-    ''' Runs on MouseUp and KeyUp, not ValueChanged, so values set from code (on load or by the
+    ''' Runs on MouseUp, KeyUp and Validated, not ValueChanged, so values set from code (on load or by the
     ''' clash reset below) never re-enter this. The KeyUp handler is a copy; change both together.
     ''' </summary>
     Private Sub NumericUpDown9_MouseUp(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles nud_invoice_jobNo.MouseUp, _
@@ -126,6 +126,17 @@ Public Class viewDataTabOptions
                 End If
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Covers mouse-wheel changes and typed values, which are committed when the control loses focus.
+    ''' </summary>
+    Private Sub NumericUpDown9_Validated(sender As System.Object, e As System.EventArgs) Handles nud_invoice_jobNo.Validated, _
+        nud_invoice_clientName.Validated, nud_invoice_category.Validated, nud_invoice_currency.Validated, nud_invoice_date.Validated, _
+        nud_invoice_orderNumber.Validated, nud_invoice_gst.Validated, nud_invoice_totalInc.Validated, nud_invoice_totalEx.Validated, _
+        nud_invoice_dueDate.Validated, nud_supinvoice_clientName.Validated, nud_supinvoice_currency.Validated, nud_supinvoice_category.Validated, _
+        nud_supinvoice_PONumber.Validated, nud_supinvoice_supplierNumber.Validated, nud_supinvoice_date.Validated, nud_supinvoice_totalEx.Validated, nud_supinvoice_totalInc.Validated
+        NumericUpDown9_MouseUp(sender, Nothing)
     End Sub
 
     Private Sub cb_invoice_jobNo_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles cb_invoice_jobNo.CheckedChanged, _
