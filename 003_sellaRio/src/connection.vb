@@ -335,10 +335,14 @@ Public Class connection
                 '' V11 encodes in UTF8
                 Dim Reader As New StreamReader(TheResponse.GetResponseStream, System.Text.Encoding.UTF8)
                 ResponseString = Reader.ReadToEnd()
+                Reader.Close()
+                TheResponse.Close()
             Else
                 '' V10 and prior says the document is UTF8 while it is actually ASCII
                 Dim Reader As New StreamReader(TheResponse.GetResponseStream, System.Text.Encoding.ASCII)
                 ResponseString = Reader.ReadToEnd()
+                Reader.Close()
+                TheResponse.Close()
                 ' Must run before the Substring below so that cleaned text is searched for the
                 ' first "<".
                 ResponseString = extra.remove_invalid(ResponseString, True)
