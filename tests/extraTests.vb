@@ -44,11 +44,11 @@ Public Class extraTests
 
     <Fact>
     Public Sub TextHelpersEscapeAndClean()
-        Assert.Equal("O&amp;&#35;039;Brien &lt;a&gt;", extra.replace_special_chars("O'Brien <a>"))
+        Assert.Equal("O&#039;Brien &lt;a&gt;", extra.replace_special_chars("O'Brien <a>"))
         Assert.Equal("a'b <c>", extra.replace_special_chars("a&#039;b &lt;c&gt;", False))
-        Assert.DoesNotMatch("['\x01]", extra.fixForSQL("O" & Chr(1) & "'Brien"))
+        Assert.Equal("O''Brien", extra.fixForSQL("O" & Chr(1) & "'Brien"))
         Assert.Equal("a-b c", extra.remove_invalid("a|b" & Chr(7) & " c"))
-        Assert.Equal("a&amp;&#35;039;b x", extra.fixForXML("a'b" & vbCrLf.Substring(1) & "x"))
+        Assert.Equal("a&#039;b x", extra.fixForXML("a'b" & vbCrLf.Substring(1) & "x"))
     End Sub
 
 End Class

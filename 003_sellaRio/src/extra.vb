@@ -115,11 +115,10 @@ Public Class extra
 			xml_writer.WriteEndElement() 'Close the element item that's based on the procedure.
 			xml_writer.WriteEndElement() 'Close the master element
 			xml_writer.Close()
-			returnJson = System.Text.Encoding.ASCII.GetString(memStream.ToArray())
-			' XmlWriter writes a UTF-8 byte order mark, and ASCII decoding turns its three
-			' bytes into "???". Any non-ASCII character in a value also becomes "?", and a
-			' literal "???" in a value is removed too.
-			returnJson = returnJson.Replace("???", "")
+			returnJson = System.Text.Encoding.UTF8.GetString(memStream.ToArray())
+			' XmlWriter writes a UTF-8 byte order mark, which is removed from the decoded
+			' text.
+			returnJson = returnJson.TrimStart(ChrW(&HFEFF))
 			Return returnJson
 		Catch ex As InternalException
 			Throw
@@ -325,15 +324,14 @@ Public Class extra
 
 	Public Shared Function replace_special_chars(ByVal line As String, Optional ByVal encode As Boolean = True)
 		If (encode) Then
-			' Each step also rewrites entities made by earlier ones, so a'b ends as
-			' a&amp;&#35;039;b.
+			' & and # are encoded first, so entities made by later steps are left intact.
+			line = line.Replace("&", "&amp;")
+			line = line.Replace("#", "&#35;")
 			line = line.Replace("'", "&#039;")
 			line = line.Replace(Chr(34), "&quot;")
-			line = line.Replace("&", "&amp;")
 			line = line.Replace("<", "&lt;")
 			line = line.Replace(">", "&gt;")
 			line = line.Replace(Chr(96), "&#96;")
-			line = line.Replace("#", "&#35;")
 			line = line.Replace("%", "&#37;")
 			line = line.Replace("^", "&#94;")
 			line = line.Replace("!", "&#33;")
@@ -347,11 +345,9 @@ Public Class extra
 		Else
 			line = line.Replace("&#039;", "'")
 			line = line.Replace("&quot;", Chr(34))
-			line = line.Replace("&amp;", "&")
 			line = line.Replace("&lt;", "<")
 			line = line.Replace("&gt;", ">")
 			line = line.Replace("&#96;", Chr(96))
-			line = line.Replace("&#35;", "#")
 			line = line.Replace("&#37;", "%")
 			line = line.Replace("&#94;", "^")
 			line = line.Replace("&#33;", "!")
@@ -361,6 +357,8 @@ Public Class extra
 			line = line.Replace("&#61;", "=")
 			line = line.Replace("&#64;", "@")
 			line = line.Replace("&#63;", "?")
+			line = line.Replace("&#35;", "#")
+			line = line.Replace("&amp;", "&")
 		End If
 		Return line
 	End Function
