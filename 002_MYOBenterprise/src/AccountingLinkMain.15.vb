@@ -178,6 +178,8 @@ Partial Public Class AccountingLinkMain
               ' matches.
               If InStr(Ex_.Message, "substituted") <> 0 And Not cb_testmode.Checked Then          'Test Mode
                 If debug = True Then common.write_debug("Record Substituted in MYOB")
+                myCmd.Transaction.Commit()
+                m_objOdbcConn.Close()
                 ' Same flagging steps as the success path above, so a substituted record is marked
                 ' exactly like an exported one.
                 client_custom_flag = New NameValueCollection
@@ -561,6 +563,7 @@ Partial Public Class AccountingLinkMain
               Else
                 lbl_clients_error.BackColor = Color.White
               End If
+              m_objOdbcConn.Close()
             End Try
 
         Next

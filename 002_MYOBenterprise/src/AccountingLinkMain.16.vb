@@ -192,6 +192,8 @@ Partial Public Class AccountingLinkMain
                 ' the record. In test mode it takes the generic error path below and is counted as
                 ' an error.
                 If (InStr(ex.Message, "substituted") And cb_testmode.Checked = False) Then
+                    m_objOdbcCmd.Transaction.Commit()
+                    m_objOdbcConn.Close()
                     Dim myNVC2 As New System.Collections.Specialized.NameValueCollection
 
                     If V11 Then
@@ -578,6 +580,7 @@ Partial Public Class AccountingLinkMain
                 Else
                     lbl_sup_error.BackColor = Color.White
                 End If
+                m_objOdbcConn.Close()
             End Try
         Next
 

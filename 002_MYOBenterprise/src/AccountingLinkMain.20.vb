@@ -274,6 +274,7 @@ Partial Public Class AccountingLinkMain
                 ' number only when test mode is off, so in test mode these messages take the error
                 ' path below.
                 If (InStr(Odbcx.Message, "Memo is blank or contains invalid characters; default substituted.") Or InStr(Odbcx.Message, " ignored")) And Not cb_testmode.Checked Then
+                    cmdUpdate.Transaction.Commit()
                     Dim warnings As New System.Collections.Specialized.NameValueCollection
                     If V11 Then
                         warnings = Search_Data.v11Flag("Payments", RegexObj.Replace(strPaymentnumber, ""))
@@ -883,6 +884,7 @@ Partial Public Class AccountingLinkMain
                 txttoadd = "Error Posting: " & ex.Message
                 common.writeLogToTalreVo(strPaymentnumber, "Payment", txttoadd, 3, "")
                 lbl_invpay_error.Text = lbl_invpay_error.Text + 1 : If lbl_invpay_error.Text >= 1 Then lbl_invpay_error.BackColor = Color.Red Else lbl_invpay_error.BackColor = Color.White
+                m_objOdbcConn.Close()
             End Try
         Next
         ' This is logged once after the loop, also when stopme ended it early.

@@ -237,6 +237,7 @@ Partial Public Class AccountingLinkMain
                 ' other error. InStr returns a position, so a match anywhere in the message text
                 ' counts.
                 If (InStr(ex.Message, "Job not found in list of detail jobs; job ignored.") Or InStr(ex.Message, "Tax code missing; default code used")) And Not cb_testmode.Checked Then
+                    com.Transaction.Commit()
                     Dim nvcflag As New NameValueCollection
                     If V11 Then
                         nvcflag = Search_Data.v11Flag("Supplier Invoices", altID)
@@ -620,6 +621,7 @@ sosorry:
                 Else
                     lbl_supinv_error.BackColor = Color.White
                 End If
+                m_objOdbcConn.Close()
             End Try
         Next
         ' This closing entry is also written when the loop was stopped early.
