@@ -173,7 +173,7 @@ Partial Public Class AccountingLinkMain
                 lbl_fix_count.Text = i & " of " & max_count
 
                 If description.Length > 255 Then
-                    description = description.Substring(0, 254)
+                    description = description.Substring(0, 255)
                 End If
 
                 If InStr(inventory_account_no, "-") <> 0 Then

@@ -304,13 +304,13 @@ Partial Public Class Search_Data
                         End If
                         sqlJobAddress = jobRecord.v10Site
                         If sqlJobAddress.Length > 25 Then
-                            sqlJobAddress = sqlJobAddress.Substring(0, 24)
+                            sqlJobAddress = sqlJobAddress.Substring(0, 25)
                         End If
                         sqlJobLinkedCustomer = jobRecord.v10CompanyName
                     End If
                     'Proccess And Validate Data On Import Set Up
                     If sqlJobManager.Length > 25 Then
-                        sqlJobManager = sqlJobManager.Substring(0, 24)
+                        sqlJobManager = sqlJobManager.Substring(0, 25)
                     End If
                     ' Description must not be Nothing. Over 255 characters it is cut to 255.
                     If jobRecord.Description.Length > 255 Then
