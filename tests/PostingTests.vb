@@ -228,8 +228,8 @@ Public Class PostingTests
     Public Sub FixInventoryJournalsReversesAJournalPostedWithTheWrongSign()
         ' Fixing (test mode) reads the journals of the date range from talreVo as v10 XML.
         withDataFile(Sub(db, talreVo)
-                         ' IJ000042 went to MYOB with its inventory line at the talreVo amount.
-                         CardTests.sql(db, "INSERT INTO Import_General_Journals (JournalNumber, Memo, AccountNumber, DebitExTaxAmount, CreditExTaxAmount) VALUES ('IJ000042', 'Stock written off - damaged pipe', '11300', '', '85.50'), ('IJ000042', 'Stock written off - damaged pipe', '51900', '85.50', '')")
+                         ' IJ000042 and IJ000043 (a whole amount) went to MYOB with their inventory lines at the talreVo amount.
+                         CardTests.sql(db, "INSERT INTO Import_General_Journals (JournalNumber, Memo, AccountNumber, DebitExTaxAmount, CreditExTaxAmount) VALUES ('IJ000042', 'Stock written off - damaged pipe', '11300', '', '85.50'), ('IJ000042', 'Stock written off - damaged pipe', '51900', '85.50', ''), ('IJ000043', 'Stock take adjustment', '11300', '120', ''), ('IJ000043', 'Stock take adjustment', '51900', '', '120')")
                          Dim gui = SetupTests.startedGui(talreVo.Host)
                          gui.Run(Sub()
                                      mainForm().Show()
@@ -242,10 +242,11 @@ Public Class PostingTests
                                      mainForm().fix_inventory_date2.Value = New Date(2024, 3, 31)
                                      mainForm().fix_inventory.PerformClick()
                                      Assert.Contains(":: Inventory Journal ::  (IJ000042) :: Fixed", mainForm().txt_history.Text)
+                                     Assert.Contains(":: Inventory Journal ::  (IJ000043) :: Fixed", mainForm().txt_history.Text)
                                      mainForm().fix_inventory.PerformClick()
                                      Assert.Contains(":: Inventory Journal ::  (IJ000042) :: Already Fixed", mainForm().txt_history.Text)
                                  End Sub)
-                         Assert.Equal("1 Stock written off - damaged pipe 11300 -85.5 / 1 Stock written off - damaged pipe 51900 85.5 / 2 Reversal for Journal IJ000042 11300 85.5 / 2 Reversal for Journal IJ000042 51900 -85.5 / 1 Stock written off - damaged pipe 11300 85.5 / 1 Stock written off - damaged pipe 51900 -85.5",
+                         Assert.Equal("1 Stock written off - damaged pipe 11300 -85.5 / 1 Stock written off - damaged pipe 51900 85.5 / 2 Stock take adjustment 11300 120 / 2 Stock take adjustment 51900 -120 / 3 Reversal for Journal IJ000042 11300 85.5 / 3 Reversal for Journal IJ000042 51900 -85.5 / 1 Stock written off - damaged pipe 11300 85.5 / 1 Stock written off - damaged pipe 51900 -85.5 / 4 Reversal for Journal IJ000043 11300 -120 / 4 Reversal for Journal IJ000043 51900 120 / 2 Stock take adjustment 11300 -120 / 2 Stock take adjustment 51900 120",
                                       sql(db, "select group_concat(GeneralJournalID, ' ', Memo, ' ', AccountNumber, ' ', TaxExclusiveAmount order by GeneralJournalLineID separator ' / ') from GeneralJournals join GeneralJournalLines using (GeneralJournalID)"))
                      End Sub, v10:=True)
     End Sub
