@@ -326,7 +326,17 @@ Public Class SetupTests
                         Assert.True(mainForm().cb_inventory.Checked)
                         Assert.False(mainForm().cb_tracking.Enabled)
 
+                        mainForm().cb_suppliers.Checked = False
+                        mainForm().cb_contractors.Checked = False
+                        mainForm().cb_suppliers.Checked = True
+                        Assert.True(mainForm().rb_vd_suppliers.Enabled)
+
                         mainForm().FolderBrowserDialog2.SelectedPath = gui.SettingsFolder
+                        mainForm().cb_manualPayments.Checked = True
+                        Assert.False(mainForm().cb_manualPayments.Checked)
+                        Assert.Equal("", setting(gui, section, "PaymentDIR"))
+                        ' The dialog shows the same window again, which the answering marks as done.
+                        CType(GetType(CommonDialog).GetField("form", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(mainForm().FolderBrowserDialog2), Form).Tag = Nothing
                         gui.Answers("Browse For Folder") = Sub(f) CType(GetType(FolderBrowserDialog).GetField("okButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(mainForm().FolderBrowserDialog2), Button).PerformClick()
                         mainForm().cb_manualPayments.Checked = True
                         Assert.Equal(gui.SettingsFolder, setting(gui, section, "PaymentDIR"))
