@@ -8,7 +8,7 @@ Imports System.Windows
 Imports System.Linq
 Imports System.Text
 Imports System.Runtime.Serialization.Json
-Imports INIFileParser
+Imports IniParser
 Imports Microsoft.Win32
 Imports Newtonsoft
 Imports Newtonsoft.Json

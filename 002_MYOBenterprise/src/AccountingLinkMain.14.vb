@@ -1,5 +1,5 @@
 Imports System.IO.Ports
-Imports INIFileParser
+Imports IniParser
 Imports Microsoft.Win32
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq

@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System.Data.Odbc
 Imports Newtonsoft.Json.Linq
-Imports INIFileParser
+Imports IniParser
 
 Partial Public Class AccountingLinkMain
     Inherits System.Windows.Forms.Form

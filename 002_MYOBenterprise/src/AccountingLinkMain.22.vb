@@ -5,8 +5,8 @@ Imports System.Threading
 Imports System.Collections.Specialized
 Imports System.IO
 Imports System.Collections
-Imports INIFileParser
-Imports INIFileParser.Model
+Imports IniParser
+Imports IniParser.Model
 Imports Newtonsoft.Json
 Imports System.Data.Odbc
 

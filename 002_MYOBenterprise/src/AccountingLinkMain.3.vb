@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Environment
 Imports Newtonsoft.Json
-Imports INIFileParser
+Imports IniParser
 Imports System.Drawing.Printing
 
 

@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Net.Security
 Imports System.Security.Cryptography.X509Certificates
-Imports INIFileParser
+Imports IniParser
 Imports System.Text
 Imports System.Xml
 Imports System.Collections.Specialized

@@ -3,7 +3,7 @@ Imports System.Data.Odbc
 Imports System.ComponentModel
 Imports System.Threading
 Imports System.Text.RegularExpressions
-Imports INIFileParser                               'parsing INI files
+Imports IniParser                               'parsing INI files
 Imports System.IO
 
 Partial Public Class AccountingLinkMain

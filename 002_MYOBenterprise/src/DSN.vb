@@ -1,5 +1,5 @@
-Imports INIFileParser.Model
-Imports INIFileParser
+Imports IniParser.Model
+Imports IniParser
 
 ''' <summary>
 ''' Unlike the other records here, these properties have no initial values, so unset ones are

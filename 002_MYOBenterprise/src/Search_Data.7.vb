@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports INIFileParser
+Imports IniParser
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 Imports MYOBenterprise.ODBC
