@@ -73,7 +73,7 @@ Public Class myobStandInTests
     Public Sub ImportedCustomerCardIsReadByTheCardQueries()
         Dim id = "CLI" & newNumber()
         import("insert into Import_Customer_Cards (FirstName, CoLastName, Address1AddressLine1, Address1City, Address1State, Address1PostCode, Address1Country, Address1Phone1, Address1Phone2, Address1Phone3, Address1Fax, Address1Email, Address1Website, Address2AddressLine1, Address2City, Address2State, Address2PostCode, Notes, ABN, CardID, PaymentIsDue, BalanceDueDays, Address1AddressLine2, Address1AddressLine3, Address1AddressLine4, Address2AddressLine2, Address2AddressLine3, Address2AddressLine4) values ('Ana', 'O''Neil', '5 Bay Road', 'C:\Drive', 'NSW', '2000', 'Australia', '02 1', '', '', '', 'ana@example.com', '', 'PO Box 9', 'Sydney', 'NSW', '2001', '', '', '" & id & "', '2', '30', '', '', '', '', '', '')")
-        ' The initial import's query of customers with both addresses (AccountingLinkMain.10.vb).
+        ' The initial import's query of customers with both addresses (AccountingLinkMain.MyobCustomers.vb).
         Dim rows = readAll("select C.CardRecordID, C.Name, C.IsInactive, C.ABN, C.IsIndividual, C.LastName, C.FirstName, A.StreetLine1, A.City, A.State, A.Postcode, A.Country, A.Phone1, A.Phone2, A.Phone3, A.Fax, A.Email, A.WWW, A.StreetLine2, A.StreetLine3, A.StreetLine4, A2.StreetLine1, A2.City, A2.State, A2.Postcode, A2.Country, A2.Phone1, A2.Phone2, A2.Phone3, A2.Fax, A2.Email, A2.WWW, A2.StreetLine2, A2.StreetLine3, A2.StreetLine4, C.CardIdentification, C.CreditLimit from Customers C LEFT OUTER JOIN Address A ON C.CardRecordID = A.CardRecordID LEFT OUTER JOIN Address A2 ON C.CardRecordID = A2.CardRecordID where C.IsInactive = 'N' and (A.CardRecordID = NULL or A.location = 1) and (A2.CardRecordID = NULL or A2.location = 2)")
         Dim card = rows.Single(Function(r) r(35) = id)
         Assert.Equal({"O'Neil, Ana", "N", "Y", "O'Neil", "Ana", "5 Bay Road", "C:\Drive"}, {card(1), card(2), card(4), card(5), card(6), card(7), card(8)})
@@ -97,7 +97,7 @@ Public Class myobStandInTests
     Public Sub ImportedInvoicePaymentAndBillAreFoundByTheDuplicateAndVerifyChecks()
         Dim no = newNumber()
         import("insert into Import_Service_Sales (CoLastName,InvoiceNumber,SaleDate,Description,AccountNumber,ExTaxAmount,IncTaxAmount,CardID,TaxCode) values (('Nguyen','" & no & "','15-12-2026','Labour','4-1000','100','110','CLI12','GST'),('Nguyen','" & no & "','15-12-2026','Parts','4-1000','50','55','CLI12','GST'))")
-        ' Invoice numbers are looked up zero-padded to 8 digits (AccountingLinkMain.19.vb).
+        ' Invoice numbers are looked up zero-padded to 8 digits (AccountingLinkMain.InvoiceChecks.vb).
         Assert.Single(readAll("select InvoiceNumber from Sales where InvoiceNumber = '0" & no & "'"))
         import("insert into Import_Receive_Payments (CoLastName, DepositAccount, ReceiptDate, InvoiceNumber, AmountApplied, CardID, TransactionID) values ('Nguyen', '1-1110', '16-12-2026', '" & no & "', '165', 'CLI12', 'CR" & no & "')")
         Assert.Single(readAll("select CustomerPaymentNumber from CustomerPayments where CustomerPaymentNumber = 'CR" & no & "'"))
