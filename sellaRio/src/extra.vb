@@ -85,7 +85,7 @@ Public Class extra
 			If Not (talreVoConnection.edition = "E" Or talreVoConnection.edition = "L" Or talreVoConnection.edition = "S") Then
 				Throw New System.Exception("talreVo Edition is not set.  Must be set to Enterpise, Streamline or Lite")
 			End If
-			Dim returnJson As String = ""
+			Dim returnXml As String = ""
 			Dim memStream = New IO.MemoryStream()
 			Dim xml_writer = System.Xml.XmlWriter.Create(memStream)
 			xml_writer.WriteStartElement("Details")
@@ -115,11 +115,11 @@ Public Class extra
 			xml_writer.WriteEndElement() 'Close the element item that's based on the procedure.
 			xml_writer.WriteEndElement() 'Close the master element
 			xml_writer.Close()
-			returnJson = System.Text.Encoding.UTF8.GetString(memStream.ToArray())
+			returnXml = System.Text.Encoding.UTF8.GetString(memStream.ToArray())
 			' XmlWriter writes a UTF-8 byte order mark, which is removed from the decoded
 			' text.
-			returnJson = returnJson.TrimStart(ChrW(&HFEFF))
-			Return returnJson
+			returnXml = returnXml.TrimStart(ChrW(&HFEFF))
+			Return returnXml
 		Catch ex As InternalException
 			Throw
 		Catch ex As Exception

@@ -254,19 +254,19 @@ Public Class procedures
                 ' "AccRecContact" and "RetrieveExport" give "AccRecContactRetrieveExport". The v10
                 ' branch ignores v11Function.
                 Dim jsonRequest As String = generateJson(talrevoConnection, v11Command & v11Function, extraLists, Me.talrevoConnection.companyID)
-                Dim xmlResponse As String = talrevoConnection.doPost(jsonRequest)
-                If xmlResponse = "" Then
+                Dim jsonResponseText As String = talrevoConnection.doPost(jsonRequest)
+                If jsonResponseText = "" Then
                     Throw New InternalException("No response received from talreVo")
                 End If
                 ' This text arrives as a non-empty body, so it has to be checked explicitly before
                 ' parsing.
-                If (xmlResponse.Contains("Fatal error: Maximum execution time of 30 seconds exceeded")) Then
+                If (jsonResponseText.Contains("Fatal error: Maximum execution time of 30 seconds exceeded")) Then
                     Throw New InternalException("Maximun Execution time of 30 seconds exceeded.")
                 End If
                 ' Item 0 is the typed list and item 1 the raw text of each row, in the same order.
-                Dim resultReutrn As List(Of Object) = parseJsonResponse(Of T)(talrevoConnection, xmlResponse)
-                returnedResults = resultReutrn(0)
-                jsonResults = resultReutrn(1)
+                Dim resultReturn As List(Of Object) = parseJsonResponse(Of T)(talrevoConnection, jsonResponseText)
+                returnedResults = resultReturn(0)
+                jsonResults = resultReturn(1)
             Else
                 ' With no entries, the v10 request is sent with Search=export, and the caller's
                 ' list object gets this entry too. An explicit Search entry, even an empty one,
