@@ -115,7 +115,6 @@ Partial Public Class AccountingLinkMain
                         End If
                     End If
                 End If
-                connectionRegKey.Close()
             Catch regexp As System.Security.SecurityException
                 txttoadd = "You do not have the permissions required to read the registry." & vbNewLine & "Defaulting to ODBC version 9 (Premier 12.5 or Accounting 18.5) for Australia."
                 MsgBox(txttoadd)

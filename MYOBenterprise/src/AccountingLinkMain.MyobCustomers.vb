@@ -597,7 +597,6 @@ Partial Public Class AccountingLinkMain
                 CustomerCardIDs.Add(x)
             End If
         End While
-        reader.Close()
         Finally
             If reader IsNot Nothing Then reader.Close()
             If command IsNot Nothing Then command.Dispose()

@@ -138,7 +138,6 @@ Partial Public Class Common
             ' must already end with one.
             Using objWrite As New System.IO.StreamWriter(thisPath + thisFileName, True) ' rather than write this to the text box before each check write the value to a text file 
                 objWrite.WriteLine(line) ' write to the text file 
-                objWrite.Close()
             End Using
         Catch ex As Exception
             AccountingLinkMain.txttoadd = "Error writing CSV File: " + ex.Message
@@ -202,7 +201,6 @@ Partial Public Class Common
 
             Using objWrite As New System.IO.StreamWriter(AccountingLinkMain.settingsPath + "\xmllog" + thistype + ".txt") ' rather than write this to the text box before each check write the value to a text file 
                 objWrite.Write(outxml) ' write to the text file 
-                objWrite.Close()
             End Using
 
             Search_Data.xml_save = ""
