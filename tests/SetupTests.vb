@@ -83,6 +83,7 @@ Public Class SetupTests
                         Gui.WaitFor(Function() mainForm().txt_test.Text.Contains("FAILED") OrElse mainForm().txt_test.Text.Contains("Connected to"), 20, Function() mainForm().txt_test.Text)
                         Assert.Contains("talreVo Authentication Details are Invalid.  Please check your username and password.", mainForm().txt_test.Text)
                         Assert.DoesNotContain("SUCCESSFUL", mainForm().txt_test.Text)
+                        Assert.True(mainForm().talrevo_changed) ' the failed test is not taken as a connection
                         Assert.False(mainForm().btn_initial_import.Enabled)
                     End Sub)
         End Using

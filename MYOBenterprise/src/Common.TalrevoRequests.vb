@@ -19,7 +19,10 @@ Partial Public Class Common
                 System.Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf ValidateCertificate
                 Dim result As String = getsimPROResponse(Nothing, False, "", "CompanySearch", Nothing, False, True, False)
 
-                If result = "" Then Exit Try
+                If result = "" Then
+                    test_talrevo = False
+                    Exit Try
+                End If
                 Dim parsedObject = JObject.Parse(result)
                 Dim companyObject = parsedObject.Item("result").Children()
 
