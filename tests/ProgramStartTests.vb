@@ -103,6 +103,35 @@ Public Class ProgramStartTests
     End Sub
 
     <Fact>
+    Public Sub AcceptedUpdateReplacesTheProgramAndAFailedDownloadPutsItBack()
+        Dim gui = SetupTests.startedGui()
+        gui.Run(Sub() mainForm().Show())
+        Dim programFolder As String = New Common().get_path()
+        Directory.CreateDirectory(programFolder)
+        Dim program = programFolder & "/MYOBenterprise.exe"
+        Dim served = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "MYOBenterprise", "src", "bin", "Debug", "net48", "MYOBenterprise.exe")
+        Try
+            File.WriteAllText(program, "installed")
+            ' A release that the update server does not hold fails to download after the program was renamed.
+            gui.Answers("A new update is Available") = Sub(f)
+                                                           mainForm().SmallRevision_toupgrade = "8"
+                                                           f.DialogResult = DialogResult.Yes
+                                                       End Sub
+            gui.Run(Sub() mainForm().Show())
+            Assert.Equal("installed", File.ReadAllText(program))
+
+            gui.Answers("A new update is Available") = Sub(f) f.DialogResult = DialogResult.Yes
+            gui.Answers("Update Successful") = Gui.Ok
+            gui.Run(Sub() mainForm().Show())
+            Assert.Equal(File.ReadAllBytes(served), File.ReadAllBytes(program))
+            Assert.Equal("installed", File.ReadAllText(programFolder & "/MYOBenterprise.old"))
+        Finally
+            File.Delete(program)
+            File.Delete(programFolder & "/MYOBenterprise.old")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LegacyRegistrySettingsAreMigrated()
         Dim gui = SetupTests.startedGui()
         Using legacy = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\talreVo_MYOB_AL")

@@ -377,6 +377,11 @@ Partial Public Class AccountingLinkMain
                         ' Read greater than zero?  Get some more!
                         bytesRead += read
                         belowBandwidth -= read
+                        ' A full buffer is doubled, so a larger file is read to its end.
+                        If belowBandwidth = 0 Then
+                            ReDim Preserve buffer(buffer.Length * 2 - 1)
+                            belowBandwidth = buffer.Length - bytesRead
+                        End If
                     End While
 
                     ' Create a stream we cam write to a file on disk
@@ -401,6 +406,8 @@ Partial Public Class AccountingLinkMain
                 Catch ex As Exception
                     txttoadd = "Error updating to latest version: " & ex.Message & vbCrLf
                     common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
+                    ' The program renamed above is put back when no new one was written.
+                    If Not File.Exists(path & "\MYOBenterprise.exe") And File.Exists(path & "\MYOBenterprise.old") Then File.Move(path & "\MYOBenterprise.old", path & "\MYOBenterprise.exe")
                     common.enable_buttons()
 
                 End Try
