@@ -51,11 +51,24 @@ Public Class CardTests
     Private Shared ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
     Private Shared ReadOnly No As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.No
 
-    ''' <summary>Answers a file dialog by typing the file name and pressing Open.</summary>
+    ''' <summary>Answers a file dialog as a user would: opens the file's folder, and picks the file if the dialog lists it.</summary>
     Private Shared Function chooseFile(fileName As String) As Action(Of Form)
         Return Sub(f)
-                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = fileName
-                   f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                   Dim name = f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
+                   Dim open = f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open")
+                   Dim list = f.Controls.OfType(Of ListView)().First()
+                   name.Text = Path.GetDirectoryName(fileName)
+                   open.PerformClick()
+                   Dim until = DateTime.Now.AddSeconds(5)
+                   While list.Items.Count = 0 AndAlso DateTime.Now < until
+                       Application.DoEvents()
+                   End While
+                   If list.Items.Cast(Of ListViewItem)().Any(Function(i) i.Text = Path.GetFileName(fileName)) Then
+                       name.Text = fileName
+                       open.PerformClick()
+                   Else
+                       f.DialogResult = DialogResult.Cancel
+                   End If
                End Sub
     End Function
 

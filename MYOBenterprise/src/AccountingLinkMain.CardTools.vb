@@ -75,7 +75,7 @@ Partial Public Class AccountingLinkMain
         Catch ex As Exception
             txttoadd = "Problem accessing directory to write Export File: " & ex.Message
             common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
-            Exit Sub
+            GoTo enableControls
         End Try
 
         tofileCards(0) = "Co./Last Name" & ControlChars.Tab & "First Name" & ControlChars.Tab & "Card ID" & ControlChars.Tab & "Record ID"
@@ -237,6 +237,7 @@ Partial Public Class AccountingLinkMain
             MsgBox("Plesae select the file saved from a MYOB Export", MsgBoxStyle.OkOnly, "No File Selected")
         End If
 
+enableControls:
         Button6.Enabled = True
         Button4.Enabled = True
         txt_exportFileName.Enabled = True
@@ -380,7 +381,7 @@ Partial Public Class AccountingLinkMain
 
         OpenFileDialog5.InitialDirectory = "C:\"
         OpenFileDialog5.Title = "Please locate your MYOB Export File"
-        OpenFileDialog5.Filter = "MYOB Export File (*.txt)|.txt"
+        OpenFileDialog5.Filter = "MYOB Export File (*.txt)|*.txt"
 
         Dim MYOBFileLocation As String = ""
 
