@@ -201,6 +201,31 @@ Public Class CardTests
     End Sub
 
     <Fact>
+    Public Sub WriteBackThatCannotOpenTheDataFileLeavesTheCardsToTheIDUpdateFile()
+        Dim db = newDataFile()
+        Try
+            Using talreVo As New TalrevoInstance()
+                Dim gui = SetupTests.startedGui(talreVo.Host)
+                gui.Answers("Initial Import Warning") = Yes
+                gui.Run(Sub()
+                            startProgram(db, 2)
+                            mainForm().cb_clients.Checked = True
+                            mainForm().cb_suppliers.Checked = False
+                            mainForm().cb_employees.Checked = False
+                            ' Once the cards go to talreVo, the data file named on the form can no longer be opened.
+                            AddHandler mainForm().lbl_import_status.TextChanged, Sub() If mainForm().lbl_import_status.Text.StartsWith("Inserting") Then mainForm().txt_location_of_data_file.Text = "no_such_file"
+                            mainForm().btn_initial_import.PerformClick()
+                            Assert.True(mainForm().lockdown)
+                        End Sub)
+                Assert.Contains(gui.Seen, Function(t) t.Contains("Initial import finished."))
+                Assert.Equal({"3, Record3", "1, Record1", "2, Record2", "3, ", "1, CLI117", "2, CLI118"}, File.ReadAllLines(Path.Combine(gui.SettingsFolder, "myobClientIDUpdate.txt")).Distinct())
+            End Using
+        Finally
+            dropDataFile(db)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UpdateSendsTheMyobCustomersToTheirTalrevoClients()
         Dim db = newDataFile()
         Try

@@ -535,10 +535,15 @@ Partial Public Class AccountingLinkMain
             End Try
 
             ' Write-back uses its own connection, built with the "recordID" variant of the
-            ' connection string. An open failure here is not caught in this method.
+            ' connection string. An open failure is logged, and every batch below then fails into
+            ' the manual import files.
             thisconn_str = myobCS("recordID")
             MYOBConnectionUpdateIDs.ConnectionString = thisconn_str
-            MYOBConnectionUpdateIDs.Open()
+            Try
+                MYOBConnectionUpdateIDs.Open()
+            Catch ex As Exception
+                common.writeLogToTalreVo("", "Error", ex.Message, 0, "")
+            End Try
             Dim commandCardUpdate As New OdbcCommand
             commandCardUpdate = MYOBConnectionUpdateIDs.CreateCommand
 
