@@ -152,8 +152,13 @@ Partial Public Class AccountingLinkMain
                 Dim jsonObj As Linq.JObject = Linq.JObject.Parse(response)
                 Dim jsonToken As Linq.JToken = jsonObj.Item("result")
 
-                newCardID = "SUP" & jsonToken.ToString
-                totalSuppliersExported = totalSuppliersExported + 1
+                If jsonToken IsNot Nothing AndAlso jsonToken.Type <> Linq.JTokenType.Null Then
+                    newCardID = "SUP" & jsonToken.ToString
+                    totalSuppliersExported = totalSuppliersExported + 1
+                Else
+                    txttoadd = "Error getting response from talreVo: " + response
+                    common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
+                End If
             Else
                 txttoadd = "Error getting response from talreVo: No Response Returned"
                 common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
@@ -388,8 +393,13 @@ Partial Public Class AccountingLinkMain
                 Dim jsonObj As Linq.JObject = Linq.JObject.Parse(response)
                 Dim jsonToken As Linq.JToken = jsonObj.Item("result")
 
-                newCardID = "EMP" & jsonToken.ToString
-                totalEmployeesExported = totalEmployeesExported + 1
+                If jsonToken IsNot Nothing AndAlso jsonToken.Type <> Linq.JTokenType.Null Then
+                    newCardID = "EMP" & jsonToken.ToString
+                    totalEmployeesExported = totalEmployeesExported + 1
+                Else
+                    txttoadd = "Error getting response from talreVo: " + response
+                    common.writeLogToTalreVo("", "Error", txttoadd, 0, "")
+                End If
             Else
                 txttoadd = "Error getting response from talreVo: No Response Returned"
                 common.writeLogToTalreVo("", "Error", txttoadd, 0, "")

@@ -582,7 +582,7 @@ Partial Public Class AccountingLinkMain
             If responseXML <> "" Then
                 Dim oJson As JObject = JObject.Parse(responseXML)
                 Dim output = oJson("result")
-                If output IsNot Nothing Then
+                If output IsNot Nothing AndAlso output.Type <> JTokenType.Null Then
                     returnValue = "CLI" + output.ToString
                     totalCustomersExported += 1
                 Else
