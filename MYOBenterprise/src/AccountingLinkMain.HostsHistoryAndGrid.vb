@@ -366,9 +366,7 @@ Partial Public Class AccountingLinkMain
                             Dim thisJob As Collections.Generic.IList(Of AccRecResult) = New Collections.Generic.List(Of AccRecResult)
                             thisJob = common.get_xml_from_talreVo("Clients", cleanthisMYOBCardID, True, False, "", "", False, True, True, False, False, False)
 
-                            ' tryName ends up following the last result only: if the last item has
-                            ' an empty contact name, the name lookup still runs even when an
-                            ' earlier item matched.
+                            ' The name lookup runs only when no result has a contact name.
                             If thisJob.Count > 0 Then 'Makes sure we actually got the customer
                                 For Each item As AccRecResult In thisJob
                                     If Not String.IsNullOrEmpty(item.AccRecContactName) Then 'If the Contact name is empty, we haven't loaded contact
@@ -379,15 +377,13 @@ Partial Public Class AccountingLinkMain
                                         Refresh()
                                         Application.DoEvents()
                                         tryName = False
-                                    Else
-                                        tryName = True
                                     End If
                                 Next
                             End If
                         End If
 
-                        ' This becomes True when the name lookup returns no results, or when the
-                        ' last one has an empty contact name; the customer then gets a NO MATCH line.
+                        ' This becomes True when the name lookup returns no result with a contact
+                        ' name; the customer then gets a NO MATCH line.
                         Dim nonameexists As Boolean = False
                         If tryName Then
                             Dim thisJob2 As Collections.Generic.IList(Of AccRecResult) = New Collections.Generic.List(Of AccRecResult)
@@ -395,14 +391,13 @@ Partial Public Class AccountingLinkMain
 
 
                             If thisJob2.Count > 0 Then 'Makes sure we actually got the customer
+                                nonameexists = True
                                 For Each item As AccRecResult In thisJob2
                                     If Not String.IsNullOrEmpty(item.AccRecContactName) Then 'If the Contact name is empty, we haven't loaded contact
                                         txt_history.AppendText("   => MYOB: " & thisMYOBName & " :: IS MATCHED TO :: talreVo: " & item.AccRecContactName & " By MYOB Card Name: " & thisMYOBName & vbNewLine)
                                         Refresh()
                                         Application.DoEvents()
                                         nonameexists = False
-                                    Else
-                                        nonameexists = True
                                     End If
                                 Next
                             Else
