@@ -106,6 +106,7 @@ Public Class sellaRioTests
         Assert.Equal("103", ids(control.searchAccRecContacts("O'Brien%"), Function(c) c.AccRecContactID))
         Assert.Empty(control.searchAccRecContacts("Nguyen"))
         Assert.Equal("Tile Right", ids(control.searchPayRecContacts("%right"), Function(c) c.AccPayContactName))
+        Assert.Equal("201:Supplier,202:Supplier,301:Contractor,302:Contractor", ids(New procedures(connect(v10Host)).searchPayRecContacts(), Function(c) c.AccPayContactID & ":" & c.Type))
         Assert.Equal("Mia Rossi", ids(control.searchEmployeess("%ross%"), Function(e) e.EmployeeName))
         Assert.Equal(2, control.searchEmployeess().Count)
     End Sub

@@ -883,9 +883,15 @@ Public Class procedures
             thisList.value = searchString
             thisList.type = "String"
             thisExtraList.Add(thisList)
-            ' Only the Supplier type is requested. Under v10 every row is given Type "Supplier".
+            ' Under v10 suppliers and contractors are two requests, as in getNewAccPayContacts.
             results = Me.getTransactions(Of AccPayResult)("Supplier", "Search", thisExtraList)
             returnedResults = Me.processAccPayContacts(results(0), results(1))
+            If Me.talrevoConnection.v11 = False And includeContractors = True Then
+                results = Me.getTransactions(Of AccPayResult)("Contractor", "Search", thisExtraList)
+                For Each retCon As AccPayResult In Me.processAccPayContacts(results(0), results(1), "Contractor")
+                    returnedResults.Add(retCon)
+                Next
+            End If
         Catch ex As Exception
             Throw
         End Try
